@@ -597,7 +597,7 @@ Public Class ctlProfileView
         f.myInit(_sDataFolder & "\CourseSettings.txt")
         With f
             .TopMost = True
-            kmtUtils.RestoreWindowLocation(f, _sDataFolder & "\CourseSettings.txt")
+            pelritoUtils.RestoreWindowLocation(f, _sDataFolder & "\CourseSettings.txt")
             .Show()
         End With
     End Sub
@@ -622,7 +622,7 @@ Public Class ctlProfileView
         f.myInit(_sDataFolder & "\CourseSettings.txt")
         With f
             .TopMost = True
-            kmtUtils.RestoreWindowLocation(f, _sDataFolder & "\CourseSettings.txt")
+            pelritoUtils.RestoreWindowLocation(f, _sDataFolder & "\CourseSettings.txt")
             .Show()
         End With
     End Sub
