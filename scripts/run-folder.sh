@@ -9,7 +9,7 @@ run="${RUN_FOLDER:-$top/run}"
 mkdir -p "$run"
 for d in C D E; do
   mkdir -p "$run/$d:"
-  cp -rn "$top/sample/$d/." "$run/$d:/"
+  [ -d "$top/sample/$d" ] && cp -rn "$top/sample/$d/." "$run/$d:/"
   ln -sfn "$d:" "$run/$(echo "$d" | tr A-Z a-z):"
 done
 echo "$run"
