@@ -243,7 +243,7 @@ Public Class ctlProfileView
             ia.SetColorMatrix(cm)
 
             g.DrawImage(_imgGloss, rect, 0, 0,
-                               _imgBk.Width, _imgBk.Height,
+                               _imgGloss.Width, _imgGloss.Height,
                                GraphicsUnit.Pixel, ia)
         End If
 
@@ -537,17 +537,17 @@ Public Class ctlProfileView
             Dim iStage As Integer = 0
             ' iStage names the file that failed; files after it keep their previous images.
             Try
-                _bmpBall = New Bitmap(_sResourcesFolder & "\graph ball.png")
+                _bmpBall = New Bitmap(File.OpenRead(_sResourcesFolder & "\graph ball.png"))
                 iStage = 1
-                _bmpFlag = New Bitmap(_sResourcesFolder & "\graph flag.png")
+                _bmpFlag = New Bitmap(File.OpenRead(_sResourcesFolder & "\graph flag.png"))
                 iStage = 2
-                _imgBk = New Bitmap(_sResourcesFolder & "\Graph Background.png")
+                _imgBk = New Bitmap(File.OpenRead(_sResourcesFolder & "\Graph Background.png"))
                 iStage = 3
-                _imgGloss = New Bitmap(_sResourcesFolder & "\Graph Foreground.png")
+                _imgGloss = New Bitmap(File.OpenRead(_sResourcesFolder & "\Graph Foreground.png"))
                 iStage = 4
-                _bmpSoil = New Bitmap(_sResourcesFolder & "\Graph Soil.png")
+                _bmpSoil = New Bitmap(File.OpenRead(_sResourcesFolder & "\Graph Soil.png"))
                 iStage = 5
-                _bmpGrass = New Bitmap(_sResourcesFolder & "\Graph Grass.png")
+                _bmpGrass = New Bitmap(File.OpenRead(_sResourcesFolder & "\Graph Grass.png"))
                 iStage = 6
             Catch ex As Exception
                 MessageBox.Show("Prob at Stage" & iStage & "=" & ex.Message)

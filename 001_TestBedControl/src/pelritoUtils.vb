@@ -87,11 +87,13 @@ Public Module pelritoUtils
     ''' The file's lines; an empty list when the file is missing.
     ''' </summary>
     Public Function ReadAllLines(ByVal sFile As String) As List(Of String)
+        sFile = NativePath(sFile)
         If Not File.Exists(sFile) Then Return New List(Of String)
         Return New List(Of String)(File.ReadAllLines(sFile))
     End Function
 
     Public Function ReadCompleteFile(ByVal sFile As String) As String
+        sFile = NativePath(sFile)
         If Not File.Exists(sFile) Then Return ""
         Return File.ReadAllText(sFile)
     End Function
@@ -100,6 +102,7 @@ Public Module pelritoUtils
     ''' Writes the text over the file, making its folder when missing.
     ''' </summary>
     Public Sub WriteCompleteFile(ByVal sFile As String, ByVal sText As String, Optional ByVal bAppend As Boolean = False)
+        sFile = NativePath(sFile)
         Dim sFolder As String = Path.GetDirectoryName(sFile)
         If sFolder <> "" AndAlso Not Directory.Exists(sFolder) Then Directory.CreateDirectory(sFolder)
         If bAppend Then
@@ -125,10 +128,12 @@ Public Module pelritoUtils
     End Sub
 
     Public Sub DeleteFile(ByVal sFile As String)
+        sFile = NativePath(sFile)
         If File.Exists(sFile) Then File.Delete(sFile)
     End Sub
 
     Public Sub DeleteFiles(ByVal sFolder As String, ByVal sPattern As String)
+        sFolder = NativePath(sFolder)
         If Not Directory.Exists(sFolder) Then Return
         For Each sFile As String In Directory.GetFiles(sFolder, sPattern)
             File.Delete(sFile)
@@ -136,13 +141,22 @@ Public Module pelritoUtils
     End Sub
 
     Public Function GetFileCount(ByVal sFolder As String, ByVal sPattern As String) As Integer
+        sFolder = NativePath(sFolder)
         If Not Directory.Exists(sFolder) Then Return 0
         Return Directory.GetFiles(sFolder, sPattern).Length
     End Function
 
     Public Sub RenameFile(ByVal sFrom As String, ByVal sTo As String)
-        File.Move(sFrom, sTo)
+        File.Move(NativePath(sFrom), NativePath(sTo))
     End Sub
+
+    ''' <summary>
+    ''' The path with "\" turned into the system's separator, the same path on Windows. Under Mono,
+    ''' File.Exists, Directory.* and new files do not follow MONO_IOMAP's "\".
+    ''' </summary>
+    Private Function NativePath(ByVal sPath As String) As String
+        Return sPath.Replace("\"c, Path.DirectorySeparatorChar)
+    End Function
 
     ''' <summary>
     ''' The folder that holds the running program, without a closing separator.

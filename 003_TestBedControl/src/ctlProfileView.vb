@@ -436,7 +436,7 @@ Public Class ctlProfileView
     Public Sub myInit(ByVal sDataFolder As String)
         _sDataFolder = sDataFolder
         ' Resources sits beside the data folder, in the same parent directory.
-        _sResourcesFolder = IO.Path.GetDirectoryName(_sDataFolder) & "\Resources"
+        _sResourcesFolder = IO.Path.GetDirectoryName(_sDataFolder.Replace("\", IO.Path.DirectorySeparatorChar)) & "\Resources"
 
         LoadSettings()
     End Sub
@@ -504,17 +504,17 @@ Public Class ctlProfileView
             Dim i = 0
             Try
 
-                _bmpBall = New Bitmap(_sResourcesFolder & "\graph ball.png")
+                _bmpBall = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\graph ball.png"))
                 i = 1
-                _bmpFlag = New Bitmap(_sResourcesFolder & "\graph flag.png")
+                _bmpFlag = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\graph flag.png"))
                 i = 2
-                _imgBk = New Bitmap(_sResourcesFolder & "\Graph Background.png")
+                _imgBk = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Background.png"))
                 i = 3
-                _imgGloss = New Bitmap(_sResourcesFolder & "\Graph Foreground.png")
+                _imgGloss = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Foreground.png"))
                 i = 4
-                _bmpSoil = New Bitmap(_sResourcesFolder & "\Graph Soil.png")
+                _bmpSoil = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Soil.png"))
                 i = 5
-                _bmpGrass = New Bitmap(_sResourcesFolder & "\Graph Grass.png")
+                _bmpGrass = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Grass.png"))
                 i = 6
             Catch ex As Exception
                 ' The stage number is how many images loaded before the failure. Images from that

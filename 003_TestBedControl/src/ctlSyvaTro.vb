@@ -39,11 +39,11 @@ Public Class ctlSyvaTro
     End Sub
 
     Private Sub ClearAllFolder()
-        Dim sFiles() As String = Directory.GetFiles(_sConfigFolder, "*.TXT")
+        Dim sFiles() As String = Directory.GetFiles(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar), "*.TXT")
         For Each sFile As String In sFiles
-            ' Only names under 8 characters go, such as "0.TXT" or "3B.TXT" trajectory files.
+            ' Only names under 7 characters go, such as "0.TXT" or "3B.TXT" trajectory files.
             ' "SyvaTro.TXT" and "Instruction.TXT" stay.
-            If Path.GetFileNameWithoutExtension(sFile).Length < 8 Then pelritoUtils.DeleteFile(sFile)
+            If Path.GetFileNameWithoutExtension(sFile).Length < 7 Then pelritoUtils.DeleteFile(sFile)
         Next
 
     End Sub
@@ -84,7 +84,7 @@ Public Class ctlSyvaTro
         ' inside the History folder, so values holding ".." or a rooted path are dropped.
         If Not IsInsideFolder(sHistoryFolder, sHoleFolder) OrElse Not IsInsideFolder(sHoleFolder, sTarget) Then Exit Sub
         SetButtonVis(btnStorage, True) ' INDICATION OF STORAGE
-        Directory.CreateDirectory(_sConfigFolder & "\History\" & sHole)
+        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHole).Replace("\", Path.DirectorySeparatorChar))
 
         ' Commas in the tee XYZ become spaces so SimpleExtract, which stops at a comma, reads all
         ' three values; UpdateOrigin turns them back. The comma before "}" lets ShotOrientation
@@ -101,8 +101,8 @@ Public Class ctlSyvaTro
         Try
             ' The trailing separator stops a sibling such as "History2" from matching the base
             ' "History".
-            Dim sFullBase As String = Path.GetFullPath(sBase).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
-            Dim sFull As String = Path.GetFullPath(sPath)
+            Dim sFullBase As String = Path.GetFullPath(sBase.Replace("\", Path.DirectorySeparatorChar)).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
+            Dim sFull As String = Path.GetFullPath(sPath.Replace("\", Path.DirectorySeparatorChar))
             Return sFull.StartsWith(sFullBase, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False
@@ -117,7 +117,7 @@ Public Class ctlSyvaTro
             ' taken. With Shot 1 to 3 present, the next is Shot 4.
             Dim iNum As Integer = pelritoUtils.GetFileCount(sFolder, "*.history") + 1
             Dim sNew As String = sFolder & "\Shot " & iNum.ToString & ".history"
-            While File.Exists(sNew)
+            While File.Exists(sNew.Replace("\", Path.DirectorySeparatorChar))
                 iNum += 1
                 sNew = sFolder & "\Shot " & iNum.ToString & ".history"
             End While
@@ -127,7 +127,7 @@ Public Class ctlSyvaTro
     End Sub
     Private Sub RenameAllFiles()
 
-        Dim sHoleFolders() As String = Directory.GetDirectories(_sConfigFolder & "\History")
+        Dim sHoleFolders() As String = Directory.GetDirectories((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
         For Each sholeFolder As String In sHoleFolders
             RenameAllFilesInSingleFolder(sholeFolder)
         Next
@@ -318,8 +318,8 @@ Public Class ctlSyvaTro
     End Sub
     Public Sub SetButtonVis(ByVal B As Button, ByVal bVis As Boolean)
 
-        If B.InvokeRequired Then
-            B.Invoke(New SetButtonVisDelegate(AddressOf SetButtonVis), B, bVis)
+        If InvokeRequired Then
+            Invoke(New SetButtonVisDelegate(AddressOf SetButtonVis), B, bVis)
             Exit Sub
         End If
 
@@ -376,13 +376,13 @@ Public Class ctlSyvaTro
 
         _sXML = "c:\temp\pinpoint\SyvaTroLive.XML"
         Directory.CreateDirectory(Path.GetDirectoryName(_sXML))
-        Directory.CreateDirectory(_sConfigFolder)
-        Directory.CreateDirectory(_sConfigFolder & "\History")
+        Directory.CreateDirectory(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
         txtXYZ.Text = sXYZ
         txtBrg.Text = sBrg
         txtHole.Text = sHole
         _iActiveHole = pelritoUtils.ToInt(sHole)
-        Directory.CreateDirectory(_sConfigFolder & "\History\" & sHole)
+        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHole).Replace("\", Path.DirectorySeparatorChar))
         ClearAllFolder()
         StartListening()
         ' A leftover instruction from an earlier run is removed before polling starts.
@@ -479,7 +479,7 @@ Public Class ctlSyvaTro
 
     Private Sub TimerInstruction_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerInstruction.Tick
 
-        Dim sFile As String = _sConfigFolder & "\Instruction.TXT"
+        Dim sFile As String = (_sConfigFolder & "\Instruction.TXT").Replace("\", Path.DirectorySeparatorChar)
         If Not IO.File.Exists(sFile) Then Exit Sub
 
         Dim sIns As String = ""

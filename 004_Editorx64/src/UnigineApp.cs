@@ -1547,7 +1547,7 @@ class UnigineApp {
 
     static bool GetPNGsize(string sPNG, ref int iWid, ref int iHgt) {
         try {
-            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(sPNG);
+            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(sPNG.Replace('\\', Path.DirectorySeparatorChar));
             iWid = myimg.Width;
             iHgt = myimg.Height;
         } catch {
@@ -2088,7 +2088,7 @@ class UnigineApp {
                     // The stretch divides by 2.9, the length the player cylinder is scaled
                     // against. A gap of 1.45 m gives 0.5.
                     float fStretch = Convert.ToSingle(d3dDist) / 2.9f;
-                    mat4 sclTrans = MathLib.scale(new vec3(_fPlayerPipeWidthfactor, _fPlayerPipeWidthfactor, fStretch));
+                    mat4 sclTrans = MathLib.scale(new vec3(_fPlayerPipeWidthfactor * _fltArcThick, _fPlayerPipeWidthfactor * _fltArcThick, fStretch));
                     pipeTrans *= sclTrans;
                     myArc.MyForeSightNodes[iNode].setWorldTransform(pipeTrans);
                     // Node 0 has no incoming segment. It copies node 1's rotation and scale, so
@@ -2199,6 +2199,7 @@ class UnigineApp {
             myArc.iForeSightBallInx = 0;
             myArc.bForeSightDisplay = true;
             myArc.iCurrentLiveCount = 0;
+            _dtSyvatroStartTime = DateTime.Now;
             _iMidSyvatroPause = 0;
             _bAnyArcAnimation = true;
             myArc.bGrowing = true;
@@ -2256,7 +2257,7 @@ class UnigineApp {
                 // The stretch divides by 2.9, the length the syvatro cylinder is scaled against.
                 // A 5.8 m gap gives a Z scale of 2.
                 float fStretch = Convert.ToSingle(d3dDist) / 2.9f;
-                mat4 sclTrans = MathLib.scale(new vec3(_fSyvatroPipeWidthfactor, _fSyvatroPipeWidthfactor, fStretch));
+                mat4 sclTrans = MathLib.scale(new vec3(_fSyvatroPipeWidthfactor * _fltArcThick, _fSyvatroPipeWidthfactor * _fltArcThick, fStretch));
                 pipeTrans *= sclTrans;
                 myArc.MyForeSightNodes[iNode - 1].setWorldTransform(pipeTrans);
                 // Ground contact is tested only after node 50, so points near the tee that sit at

@@ -4,7 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using System.IO;
 
-using kmt;
+using pelrito;
 using Unigine;
 
 namespace Editor_x64
@@ -119,15 +119,15 @@ namespace Editor_x64
                     {
                         if (sGetWhat == "TEE")
                         {
-                            fX = kmtUtils.ToFloat(parts[1]);
-                            fY = kmtUtils.ToFloat(parts[2]);
-                            fZ = kmtUtils.ToFloat(parts[3]);
+                            fX = pelritoUtils.ToFloat(parts[1]);
+                            fY = pelritoUtils.ToFloat(parts[2]);
+                            fZ = pelritoUtils.ToFloat(parts[3]);
                         }
                         if (sGetWhat == "PIN")
                         {
-                            fX = kmtUtils.ToFloat(parts[4]);
-                            fY = kmtUtils.ToFloat(parts[5]);
-                            fZ = kmtUtils.ToFloat(parts[6]);
+                            fX = pelritoUtils.ToFloat(parts[4]);
+                            fY = pelritoUtils.ToFloat(parts[5]);
+                            fZ = pelritoUtils.ToFloat(parts[6]);
                         }
                         // Returns true on the first matching hole even when sGetWhat is neither
                         // "TEE" nor "PIN", leaving the ref values untouched.
@@ -162,13 +162,13 @@ namespace Editor_x64
                     {
                         if (sGetWhat == "TEE")
                         {
-                            dX = kmtUtils.ToDouble(parts[1]);
-                            dY = kmtUtils.ToDouble(parts[2]);
+                            dX = pelritoUtils.ToDouble(parts[1]);
+                            dY = pelritoUtils.ToDouble(parts[2]);
                         }
                         if (sGetWhat == "PIN")
                         {
-                            dX = kmtUtils.ToDouble(parts[3]);
-                            dY = kmtUtils.ToDouble(parts[4]);
+                            dX = pelritoUtils.ToDouble(parts[3]);
+                            dY = pelritoUtils.ToDouble(parts[4]);
                         }
                     }
                 }

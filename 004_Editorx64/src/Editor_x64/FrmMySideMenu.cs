@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using pelrito;
-using static Editor_x64.Form1;
 using static TestBedControl.ctlJoystick;
 
 namespace Editor_x64
