@@ -626,8 +626,8 @@ Public Class pelritoMaths
             End If
         Next
         ' A loop that runs to the end leaves n at pts.Count - 1; this clamps it to the last
-        ' segment's start.
-        If n > (pts.Count - 2) Then n = (pts.Count - 2)
+        ' segment's start and takes that segment back off the distance.
+        If n > (pts.Count - 2) Then n = (pts.Count - 2) : dTotalDist -= dBaseLen
         dpt.X = pts(n).X
         dpt.Y = pts(n).Y
 
@@ -781,7 +781,7 @@ Public Class pelritoMaths
         Dim dptFirst As New dPT3d(sGEOM)
         Dim pts As New List(Of dPT3d)
         Dim bPolygon As Boolean = False
-        If sFieldName.Contains("Start") Or sFieldName.Contains("End") Or sFieldName.Contains("CentralEasting") Or
+        If sFieldName.Contains("Start") Or sFieldName.Contains("End") Or sFieldName.Contains("Central") Or
                                 sFieldName.Contains("Extent 1") Or sFieldName.Contains("Extent 2") Or sFieldName.Contains("Centroid") Then
             If sGEOM.Contains("POLYGON") Or sGEOM.Contains("LINESTRING") Then
                 If sGEOM.Contains("POLYGON") Then
