@@ -47,7 +47,7 @@ Partial Public Class ctlSyvaTro
         pelritoUtils.WriteCompleteFile(_sConfigFolder & "\" & iBall.ToString & ".TXT", iBall.ToString & "," & dNewX.ToString("0.000") & "," & dNewY.ToString("0.000") & "," & dNewZ.ToString("0.000"))
     End Sub
     Private Sub ClearAllFolder()
-        Dim aryFiles() As String = Directory.GetFiles(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar), "*.TXT")
+        Dim aryFiles() As String = Directory.GetFiles(NativePath(_sConfigFolder), "*.TXT")
         For Each sFile In aryFiles
             ' Trajectory files are named by update number and ball letter, all under 7 characters.
             ' "SyvaTro" has 7 and "Instruction" more, so settings and instructions are kept.
@@ -98,7 +98,7 @@ Partial Public Class ctlSyvaTro
         SetButtonVis(btnStorage, True)
 
 
-        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHoleNum).Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History\" & sHoleNum))
         ' Commas in the tee XYZ become spaces because SimpleExtract ends a value at the first
         ' comma; UpdateOrigin turns them back. The trailing comma ends the ShotOrientation value.
         Const sExtraBit As String = ",{""ShotOrigin"":""{XYZ}"",""ShotOrientation"":""{BRG}"",}"
@@ -114,7 +114,7 @@ Partial Public Class ctlSyvaTro
 
     End Sub
     Private Function IsPlainName(ByVal sName As String) As Boolean
-        Return sName.Replace("\", Path.DirectorySeparatorChar).IndexOfAny(Path.GetInvalidFileNameChars()) < 0 AndAlso sName.Trim("."c, " "c) <> ""
+        Return NativePath(sName).IndexOfAny(Path.GetInvalidFileNameChars()) < 0 AndAlso sName.Trim("."c, " "c) <> ""
     End Function
     Private Sub RenameAllFilesInSingleFolder(ByVal sFolder As String)
 
@@ -125,7 +125,7 @@ Partial Public Class ctlSyvaTro
             ' The number starts after the count of existing .history files and steps past names
             ' already taken, so a gap left by a deleted file never leads to an overwrite.
             Dim sNewFileName As String = sFolder & "\Shot " & iVal.ToString & ".history"
-            Do While File.Exists(sNewFileName.Replace("\", Path.DirectorySeparatorChar))
+            Do While File.Exists(NativePath(sNewFileName))
                 iVal += 1
                 sNewFileName = sFolder & "\Shot " & iVal.ToString & ".history"
             Loop
@@ -136,7 +136,7 @@ Partial Public Class ctlSyvaTro
 
     Private Sub RenameAllFiles()
 
-        Dim aryFolders() As String = Directory.GetDirectories((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
+        Dim aryFolders() As String = Directory.GetDirectories(NativePath(_sConfigFolder & "\History"))
         For Each sFolder In aryFolders
             RenameAllFilesInSingleFolder(sFolder)
 
@@ -408,14 +408,14 @@ Partial Public Class ctlSyvaTro
         _sXML = "c:\temp\pinpoint\SyvaTroLive.XML"
         Directory.CreateDirectory(Path.GetDirectoryName(_sXML))
 
-        Directory.CreateDirectory(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar))
-        Directory.CreateDirectory((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History"))
         txtXYZ.Text = sXYZ
         txtBrg.Text = sBrg
         txtHole.Text = sHole
         ' Set before StartListening so hole filtering applies from the first message.
         _iActiveHole = pelritoUtils.ToInt(sHole)
-        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHole).Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History\" & sHole))
         ClearAllFolder()
         StartListening()
 
@@ -524,7 +524,7 @@ Partial Public Class ctlSyvaTro
 
     End Sub
     Private Sub TimerInstruction_Tick(sender As System.Object, e As System.EventArgs) Handles TimerInstruction.Tick
-        Dim sFile As String = (_sConfigFolder & "\Instruction.TXT").Replace("\", Path.DirectorySeparatorChar)
+        Dim sFile As String = NativePath(_sConfigFolder & "\Instruction.TXT")
         If File.Exists(sFile) Then
             Dim sData As String = ""
             Try

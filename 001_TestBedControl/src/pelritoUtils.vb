@@ -154,7 +154,7 @@ Public Module pelritoUtils
     ''' The path with "\" turned into the system's separator, the same path on Windows. Under Mono,
     ''' File.Exists, Directory.* and new files do not follow MONO_IOMAP's "\".
     ''' </summary>
-    Private Function NativePath(ByVal sPath As String) As String
+    Public Function NativePath(ByVal sPath As String) As String
         Return sPath.Replace("\"c, Path.DirectorySeparatorChar)
     End Function
 

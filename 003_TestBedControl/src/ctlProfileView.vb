@@ -436,7 +436,7 @@ Public Class ctlProfileView
     Public Sub myInit(ByVal sDataFolder As String)
         _sDataFolder = sDataFolder
         ' Resources sits beside the data folder, in the same parent directory.
-        _sResourcesFolder = IO.Path.GetDirectoryName(_sDataFolder.Replace("\", IO.Path.DirectorySeparatorChar)) & "\Resources"
+        _sResourcesFolder = IO.Path.GetDirectoryName(NativePath(_sDataFolder)) & "\Resources"
 
         LoadSettings()
     End Sub

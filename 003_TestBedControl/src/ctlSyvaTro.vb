@@ -39,7 +39,7 @@ Public Class ctlSyvaTro
     End Sub
 
     Private Sub ClearAllFolder()
-        Dim sFiles() As String = Directory.GetFiles(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar), "*.TXT")
+        Dim sFiles() As String = Directory.GetFiles(NativePath(_sConfigFolder), "*.TXT")
         For Each sFile As String In sFiles
             ' Only names under 7 characters go, such as "0.TXT" or "3B.TXT" trajectory files.
             ' "SyvaTro.TXT" and "Instruction.TXT" stay.
@@ -84,7 +84,7 @@ Public Class ctlSyvaTro
         ' inside the History folder, so values holding ".." or a rooted path are dropped.
         If Not IsInsideFolder(sHistoryFolder, sHoleFolder) OrElse Not IsInsideFolder(sHoleFolder, sTarget) Then Exit Sub
         SetButtonVis(btnStorage, True) ' INDICATION OF STORAGE
-        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHole).Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History\" & sHole))
 
         ' Commas in the tee XYZ become spaces so SimpleExtract, which stops at a comma, reads all
         ' three values; UpdateOrigin turns them back. The comma before "}" lets ShotOrientation
@@ -101,8 +101,8 @@ Public Class ctlSyvaTro
         Try
             ' The trailing separator stops a sibling such as "History2" from matching the base
             ' "History".
-            Dim sFullBase As String = Path.GetFullPath(sBase.Replace("\", Path.DirectorySeparatorChar)).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
-            Dim sFull As String = Path.GetFullPath(sPath.Replace("\", Path.DirectorySeparatorChar))
+            Dim sFullBase As String = Path.GetFullPath(NativePath(sBase)).TrimEnd(Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar) & Path.DirectorySeparatorChar
+            Dim sFull As String = Path.GetFullPath(NativePath(sPath))
             Return sFull.StartsWith(sFullBase, StringComparison.OrdinalIgnoreCase)
         Catch ex As Exception
             Return False
@@ -117,7 +117,7 @@ Public Class ctlSyvaTro
             ' taken. With Shot 1 to 3 present, the next is Shot 4.
             Dim iNum As Integer = pelritoUtils.GetFileCount(sFolder, "*.history") + 1
             Dim sNew As String = sFolder & "\Shot " & iNum.ToString & ".history"
-            While File.Exists(sNew.Replace("\", Path.DirectorySeparatorChar))
+            While File.Exists(NativePath(sNew))
                 iNum += 1
                 sNew = sFolder & "\Shot " & iNum.ToString & ".history"
             End While
@@ -127,7 +127,7 @@ Public Class ctlSyvaTro
     End Sub
     Private Sub RenameAllFiles()
 
-        Dim sHoleFolders() As String = Directory.GetDirectories((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
+        Dim sHoleFolders() As String = Directory.GetDirectories(NativePath(_sConfigFolder & "\History"))
         For Each sholeFolder As String In sHoleFolders
             RenameAllFilesInSingleFolder(sholeFolder)
         Next
@@ -376,13 +376,13 @@ Public Class ctlSyvaTro
 
         _sXML = "c:\temp\pinpoint\SyvaTroLive.XML"
         Directory.CreateDirectory(Path.GetDirectoryName(_sXML))
-        Directory.CreateDirectory(_sConfigFolder.Replace("\", Path.DirectorySeparatorChar))
-        Directory.CreateDirectory((_sConfigFolder & "\History").Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History"))
         txtXYZ.Text = sXYZ
         txtBrg.Text = sBrg
         txtHole.Text = sHole
         _iActiveHole = pelritoUtils.ToInt(sHole)
-        Directory.CreateDirectory((_sConfigFolder & "\History\" & sHole).Replace("\", Path.DirectorySeparatorChar))
+        Directory.CreateDirectory(NativePath(_sConfigFolder & "\History\" & sHole))
         ClearAllFolder()
         StartListening()
         ' A leftover instruction from an earlier run is removed before polling starts.
@@ -479,7 +479,7 @@ Public Class ctlSyvaTro
 
     Private Sub TimerInstruction_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerInstruction.Tick
 
-        Dim sFile As String = (_sConfigFolder & "\Instruction.TXT").Replace("\", Path.DirectorySeparatorChar)
+        Dim sFile As String = NativePath(_sConfigFolder & "\Instruction.TXT")
         If Not IO.File.Exists(sFile) Then Exit Sub
 
         Dim sIns As String = ""

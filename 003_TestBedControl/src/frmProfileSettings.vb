@@ -16,7 +16,7 @@ Public Class frmProfileSettings
     Public Sub ApplyProfileGroup(ByVal sLib As String)
         ' The library sits beside the config file, named after the profile group: group "Indoor"
         ' becomes "Indoor.putlib" in the config file's folder.
-        RestoreLib(IO.Path.GetDirectoryName(_sConfigFile.Replace("\", IO.Path.DirectorySeparatorChar)) & "\" & sLib & ".putlib")
+        RestoreLib(IO.Path.GetDirectoryName(NativePath(_sConfigFile)) & "\" & sLib & ".putlib")
         ' Writes the library's values into the config file so they become the current settings. No
         ' change event is raised here; only Button1 raises eProfileSettingsChanged.
         SaveSettings(_sConfigFile)

@@ -1547,7 +1547,7 @@ class UnigineApp {
 
     static bool GetPNGsize(string sPNG, ref int iWid, ref int iHgt) {
         try {
-            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(sPNG.Replace('\\', Path.DirectorySeparatorChar));
+            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(TestBedControl.pelritoUtils.NativePath(sPNG));
             iWid = myimg.Width;
             iHgt = myimg.Height;
         } catch {

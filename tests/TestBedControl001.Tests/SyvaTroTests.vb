@@ -19,10 +19,7 @@ Public Class SyvaTroTests
     Private _iShot As Integer = 0
 
     Public Sub New()
-        _sRoot = AppDomain.CurrentDomain.BaseDirectory
-        Do Until IO.File.Exists(IO.Path.Combine(_sRoot, "stubs", "syvatro", "server.js"))
-            _sRoot = IO.Path.GetDirectoryName(_sRoot.TrimEnd("/"c, "\"c))
-        Loop
+        _sRoot = RepoRoot()
         _sData = IO.Path.Combine(_sRun, "D:", "my UniGen Projects", "unigineApp", "data", "SyvaTro")
         _sSettings = IO.Path.Combine(_sData, "SyvaTro.TXT")
         IO.Directory.CreateDirectory(_sData)
