@@ -2011,8 +2011,8 @@ class UnigineApp {
             fArcRadius = pelrito.pelritoUtils.ToFloat(sRadius);
         }
         ArcAnimate myArc = _myArcs[iArc];
-        // Nodes are created only the first time an arc index is prepared. Later definitions move
-        // the existing nodes, so they must not carry more points than the first one.
+        // Nodes are created the first time an arc index is prepared. Later definitions move the
+        // existing nodes and add nodes for the points beyond them.
         if (myArc.MyForeSightNodes == null) {
             myArc.MyForeSightNodes = new List<NodeReference>();
             bNewNodes = true;
@@ -2051,7 +2051,7 @@ class UnigineApp {
                 float lx = pelrito.pelritoUtils.ToFloat(f[0]);
                 float ly = pelrito.pelritoUtils.ToFloat(f[1]);
                 float lz = pelrito.pelritoUtils.ToFloat(f[2]);
-                if (bNewNodes) {
+                if (bNewNodes || iNode >= myArc.MyForeSightNodes.Count) {
                     myArc.MyForeSightNodes.Add(AddCylinderNode(editor, lx, ly, lz, "Cylinder" + (iArc + 1).ToString() + ".node", "Flt" + iArc.ToString() + "-" + iNode.ToString(), true, true));
                     if (nParent != null) {
                         myArc.MyForeSightNodes[iNode].setParent(nParent);
@@ -3039,7 +3039,7 @@ class UnigineApp {
         // so a value of 0 keeps the card centred.
         float fSideOffset = fSize * ((t.m22 - 1) * 20);
         bill.setSize(fSize * fAspect, fSize);
-        bill.setOffset(new vec3(fSideOffset * 6, fSize * 2 * fVertOffset, 0));
+        bill.setOffset(new vec3(fSideOffset * 6, fSize * 2 * fVertOffset * (float)_dLabelZfactor, 0));
     }
 
     static void ScaleBillBoards() {

@@ -125,7 +125,7 @@ namespace Unigine {
             if (!World.Opens(sFile)) return 0;
             using (MemoryStream ms = new MemoryStream(File.ReadAllBytes(sFile)))
             using (Bitmap b = new Bitmap(ms))
-                Set(new Bitmap(b));
+                Set(b.Clone(new Rectangle(0, 0, b.Width, b.Height), PixelFormat.Format24bppRgb));
             return 1;
         }
 

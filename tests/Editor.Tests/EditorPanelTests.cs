@@ -1,5 +1,7 @@
 using System;
 using System.Diagnostics;
+using System.Drawing;
+using System.Drawing.Imaging;
 using System.Globalization;
 using System.IO;
 using System.Linq;
@@ -156,10 +158,30 @@ namespace EditorTests
         {
             using (var run = new EditorRun())
             {
+                // An aerial in quarters: red and green on top (north), blue and yellow below.
+                using (var bmp = new Bitmap(64, 64))
+                {
+                    using (Graphics g = Graphics.FromImage(bmp))
+                    {
+                        g.FillRectangle(Brushes.Red, 0, 0, 32, 32);
+                        g.FillRectangle(Brushes.Lime, 32, 0, 32, 32);
+                        g.FillRectangle(Brushes.Blue, 0, 32, 32, 32);
+                        g.FillRectangle(Brushes.Yellow, 32, 32, 32, 32);
+                    }
+                    bmp.Save(Path.Combine(run.Course, "RAWDATA", "Aerial", "unigineApp.jpg"), ImageFormat.Png);
+                }
                 run.ClickMenu("button1");
                 run.ClickMenu("btnLoadAerial");
                 string sTiles = Path.Combine(run.Data, "Tiles");
                 Assert.Equal(17, Directory.GetFiles(sTiles, "*.dds").Length);
+                // Surface 00x00 is the south-west corner, 03x03 the north-east.
+                using (var sw = new Bitmap(Path.Combine(sTiles, "00x00.dds")))
+                using (var ne = new Bitmap(Path.Combine(sTiles, "03x03.dds")))
+                {
+                    Color c = sw.GetPixel(128, 128), d = ne.GetPixel(128, 128);
+                    Assert.True(c.B > 200 && c.R < 60 && c.G < 60, "south-west " + c);
+                    Assert.True(d.G > 200 && d.R < 60 && d.B < 60, "north-east " + d);
+                }
                 Assert.Contains("Aerial Applied", run.Messages);
                 run.ClickMenu("btnLoadAerial");
                 Assert.Contains("Aerial Quickly Applied", run.Messages);

@@ -124,6 +124,10 @@ public class InPlayTests
             Click(f, "btnPrepareArc");
             Assert.Equal(130f, X("Flt0-1"), 2);
             Assert.Equal(40f, Z("Flt0-1"), 2);
+            // A flight grows: the same player's arc prepared again with one more point.
+            Text(f, "txtPoints", "100,100,20\r\n130,100,40\r\n160,100,20\r\n190,100,5");
+            Click(f, "btnPrepareArc");
+            Assert.Equal(190f, X("Flt0-3"), 2);
             Check(f, "chkArc", true);
             Thread.Sleep(100);
             EditorRun.Call("MultipleArcAnimation");
@@ -147,8 +151,10 @@ public class InPlayTests
             Click(f, "btnPrepareArc");
             mat4 t = EditorRun.Node("Flt0-1").getWorldTransform();
             Assert.Equal(0.3, Math.Sqrt(t.m00 * t.m00 + t.m10 * t.m10 + t.m20 * t.m20), 3);
-            Text(f, "txtValue", "0");
+            // An empty box is sent as 0.
+            Text(f, "txtValue", "");
             Click(f, "btnArcThick");
+            Assert.Equal(1f, (float)EditorRun.Get("_fltArcThick"));
         }
     }
 
@@ -216,13 +222,28 @@ public class InPlayTests
         using (EditorRun r = Start())
         {
             frmGame f = Game(r);
+            Text(f, "txtPoints", "600,500,0");
+            Click(f, "btnPlaceBall");
             Text(f, "txtValue", "0.08");
             Click(f, "btnLabelSize");
-            Text(f, "txtValue", "2");
+            Text(f, "txtValue", "1");
+            Click(f, "btnLabelHeight");
+            float fRaise1 = LabelRaise("GameBill1");
+            Text(f, "txtValue", "3");
             Click(f, "btnLabelHeight");
             Assert.Equal(0.08, (double)EditorRun.Get("_dLabelfactor"));
-            Assert.Equal(2.0, (double)EditorRun.Get("_dLabelZfactor"));
+            Assert.True(fRaise1 > 0);
+            Assert.Equal(3 * fRaise1, LabelRaise("GameBill1"), 4);
+            Text(f, "txtValue", "1");
+            Click(f, "btnLabelHeight");
         }
+    }
+
+    /// <summary>The billboard's label offset above its node once scaled for the camera.</summary>
+    static float LabelRaise(string sNode)
+    {
+        EditorRun.Call("ScaleSingleBillBoard", sNode);
+        return ((vec3)Private(EditorRun.Node(sNode), "_vOffset")).y;
     }
 
     [Fact]
@@ -341,6 +362,7 @@ public class InPlayTests
             Click(f, "btnPuttBill");
             Assert.Equal(1094.362f, X("PuttBill1"), 2);
             Check(f, "chkPuttBill", true);
+            Assert.True(On("PuttBill1"));
             Assert.Equal(1f, Param("MyPlayerBill1")[3]);
         }
     }
@@ -365,6 +387,9 @@ public class InPlayTests
     {
         using (EditorRun r = Start())
         {
+            // Before any putt is prepared there is no aim point, and no aim line to draw.
+            Check(Open<lnkFullClearAll>(r, "btnPutt", "_frmPutt"), "chkAimLine", true);
+            Check(Open<lnkFullClearAll>(r, "btnPutt", "_frmPutt"), "chkAimLine", false);
             lnkFullClearAll f = Putt(r);
             Check(f, "chkAimPoint", true);
             Assert.True(On("AimPoint"));
@@ -619,8 +644,10 @@ public class InPlayTests
             Text(f, "txtValue", "1");
             Click(f, "btnArcThick");
             Assert.Equal(2f, (float)EditorRun.Get("_fltArcThick"));
-            Text(f, "txtValue", "0");
+            // An empty box is sent as 0.
+            Text(f, "txtValue", "");
             Click(f, "btnArcThick");
+            Assert.Equal(1f, (float)EditorRun.Get("_fltArcThick"));
             Check(f, "chkPro", true);
             Assert.True((bool)EditorRun.Get("_bProTracerMode"));
             Check(f, "chkPro", false);

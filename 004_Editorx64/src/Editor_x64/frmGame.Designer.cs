@@ -108,6 +108,7 @@ namespace Editor_x64
             //
             // txtPoints
             //
+            this.txtPoints.AcceptsReturn = true;
             this.txtPoints.Multiline = true;
             this.txtPoints.ScrollBars = System.Windows.Forms.ScrollBars.Vertical;
             this.txtPoints.Name = "txtPoints";

@@ -126,7 +126,7 @@ namespace Editor_x64
             int iCode = pelritoUtils.ToInt(c.Tag);
             int iPlayer = cboPlayer.SelectedIndex;
             string sShortName = iPlayer < 0 ? "" : DB.GetPlayerShortName(_lstPlayerIDs[iPlayer]);
-            RaiseGameEvent(iCode, GameParams(iCode, bOn, iPlayer, sShortName, PointsDef(txtPoints.Text), txtValue.Text, pnlColor.BackColor, cboHole.Text));
+            RaiseGameEvent(iCode, GameParams(iCode, bOn, iPlayer, sShortName, PointsDef(txtPoints.Text), pelritoUtils.ToDouble(txtValue.Text).ToString(CultureInfo.InvariantCulture), pnlColor.BackColor, cboHole.Text));
         }
 
         private void pnlColor_Click(object sender, EventArgs e)

@@ -34,6 +34,7 @@ namespace Editor_x64
             //
             // MyTimeLine1
             //
+            this.MyTimeLine1.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(64)))), ((int)(((byte)(64)))), ((int)(((byte)(64)))));
             this.MyTimeLine1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             this.MyTimeLine1.Location = new System.Drawing.Point(12, 28);
             this.MyTimeLine1.Name = "MyTimeLine1";
@@ -49,6 +50,7 @@ namespace Editor_x64
             //
             // MyTimeLine2
             //
+            this.MyTimeLine2.BackColor = System.Drawing.Color.FromArgb(((int)(((byte)(64)))), ((int)(((byte)(64)))), ((int)(((byte)(64)))));
             this.MyTimeLine2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle;
             this.MyTimeLine2.Location = new System.Drawing.Point(12, 126);
             this.MyTimeLine2.Name = "MyTimeLine2";

@@ -115,7 +115,7 @@ namespace Editor_x64
                 case 8: return (cboPlayer.SelectedIndex + 1) + "," + sOnOff;
                 case 12: case 14: case 15: return sNum;
                 case 16: return bOn ? txtAimPoint.Text : "";
-                case 17: return bOn ? PuttXY(false) + "|" + txtAimPoint.Text : "";
+                case 17: return bOn && txtAimPoint.Text != "" ? PuttXY(false) + "|" + txtAimPoint.Text : "";
                 case 20: return c == btnAllFlags ? "" : sHole + "," + PuttXY(true) + ",0";
                 case 21: return cboGroup.Text;
                 case 41: return sHole + ",PIN";
