@@ -2193,9 +2193,10 @@ class UnigineApp {
         }
         ArcAnimate myArc = _mySyvatroArcs[iArc];
         if (myArc.MyForeSightNodes == null) return;
-        // A new arc resets its counters only when it is not already displaying. Further messages
-        // for the same arc append to the running animation.
+        // A new arc resets its counters only when it is not already displaying, and the earlier
+        // shot's pipes go. Further messages for the same arc append to the running animation.
         if (!myArc.bForeSightDisplay) {
+            ImmedieteSyvatroRemoval();
             myArc.iForeSightBallInx = 0;
             myArc.bForeSightDisplay = true;
             myArc.iCurrentLiveCount = 0;

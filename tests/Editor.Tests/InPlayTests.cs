@@ -590,6 +590,13 @@ public class InPlayTests
             Thread.Sleep(400);
             EditorRun.Call("MultipleArcAnimation");
             Assert.True(On("SyvatroFlt0-2"));
+            // The tracer ends after 100 frames without a new point; a shorter next shot clears it.
+            for (int i = 0; i < 102; i++) EditorRun.Call("MultipleArcAnimation");
+            File.WriteAllText(SyvaTroFile(r, "1.TXT"), "0,0.000,100,100,10|1,0.000,110,90,15\r\n150,");
+            Click(f, "btnRefresh");
+            Click(f, "btnSendTraj");
+            EditorRun.Call("MultipleArcAnimation");
+            Assert.False(On("SyvatroFlt0-2"));
         }
     }
 
@@ -700,8 +707,11 @@ public class InPlayTests
         {
             Directory.CreateDirectory(SyvaTroFile(r, Path.Combine("History", "10")));
             File.WriteAllText(SyvaTroFile(r, Path.Combine("History", "10", "Shot 1.history")), "{}");
+            // A message not yet renamed to its .history file is not offered.
+            File.WriteAllText(SyvaTroFile(r, Path.Combine("History", "10", "7.msg")), "{}");
             frmSyvatro f = Syvatro(r);
             Click(f, "btnRefresh");
+            Assert.Single(((ListBox)Find(f, "lstHistory")).Items);
             ((ListBox)Find(f, "lstHistory")).SelectedIndex = 0;
             Click(f, "btnReplay");
             Assert.Equal("PLAY:Shot 1.history", File.ReadAllText(SyvaTroFile(r, "Instruction.TXT")));

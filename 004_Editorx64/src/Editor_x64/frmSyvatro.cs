@@ -143,7 +143,7 @@ namespace Editor_x64
             string sHistory = _sSyvaTroFolder + @"\History\" + pelritoUtils.GetSetting("ACTIVEHOLE", _sSyvaTroFolder + @"\SyvaTro.TXT");
             if (Directory.Exists(sHistory))
             {
-                foreach (string sFile in Directory.GetFiles(sHistory).Where(s => s.EndsWith(".history") || s.EndsWith(".msg")))
+                foreach (string sFile in Directory.GetFiles(sHistory).Where(s => s.EndsWith(".history")))
                     lstHistory.Items.Add(Path.GetFileName(sFile.Replace('\\', '/')));
             }
         }
