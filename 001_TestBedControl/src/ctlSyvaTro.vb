@@ -362,6 +362,10 @@ Partial Public Class ctlSyvaTro
         SubScribe()
 
     End Sub
+    ' A dropped connection lets StartListening open a new one.
+    Private Sub wsClosed(sender As Object, e As EventArgs)
+        _bIsOpen = False
+    End Sub
     Private Sub StartListening()
         ' INIT reaches here again; while _bIsOpen is True, no second socket or handler set is
         ' made.
@@ -370,6 +374,7 @@ Partial Public Class ctlSyvaTro
 
             AddHandler _ws.MessageReceived, AddressOf wsMessageRecieved
             AddHandler _ws.Opened, AddressOf wsOpened
+            AddHandler _ws.Closed, AddressOf wsClosed
             _ws.Open()
             TimerBeat.Enabled = True
         End If

@@ -488,6 +488,7 @@ Public Class pelritoMaths
     ''' </summary>
     Public Shared Function PointInPolygon(sJFL As String, dPT As dPT3d) As String
         Dim sRes As String = ""
+        sJFL = NativePath(sJFL)
         If Not IO.File.Exists(sJFL) Then Return ""
         Dim objReader As New IO.StreamReader(sJFL)
         Do
@@ -520,6 +521,7 @@ Public Class pelritoMaths
 
     Public Shared Function PointInPolygonGroup(sINX As String, dPT As dPT3d) As String
         Dim sRes As String = ""
+        sINX = NativePath(sINX)
         If Not IO.File.Exists(sINX) Then Return ""
 
         ' Each index line is a name then four numbers; the data file is <name>.JFL beside the

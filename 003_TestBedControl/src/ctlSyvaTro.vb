@@ -61,9 +61,9 @@ Public Class ctlSyvaTro
         iPos += sFieldName.Length + 1
         Dim iEndPos As Integer = sLine.IndexOf(",", iPos)
         Dim iEndPos2 As Integer = sLine.IndexOf("}", iPos)
-        ' A missing "}" gives -1 and wins the comparison, and a missing comma leaves -1. So both a
-        ' comma and a "}" must follow the value somewhere in the line, or the result is empty.
-        If iEndPos2 < iEndPos Then iEndPos = iEndPos2
+        ' The value ends at the nearer of a comma and a "}" that follow it; with neither, the
+        ' result is empty.
+        If iEndPos2 >= 0 AndAlso (iEndPos < 0 OrElse iEndPos2 < iEndPos) Then iEndPos = iEndPos2
         If iEndPos < 0 Then Return ""
         Dim sRes As String = sLine.Substring(iPos, iEndPos - iPos)
         sRes = sRes.Trim(""""c)
@@ -343,13 +343,18 @@ Public Class ctlSyvaTro
         SubScribe()
 
     End Sub
+    ' A dropped connection lets StartListening open a new one.
+    Private Sub wsClosed(ByVal sender As Object, ByVal e As System.EventArgs)
+        _bIsOpen = False
+    End Sub
     Private Sub StartListening()
-        ' _bIsOpen is set only when the socket reports Opened.
+        ' _bIsOpen is set when the socket reports Opened and cleared when it reports Closed.
         If _bIsOpen Then Exit Sub
 
         _ws = New WebSocket4Net.WebSocket(_sServer, "", Nothing, Nothing, "", "", WebSocketVersion.None, Nothing)
         AddHandler _ws.MessageReceived, AddressOf wsMessageRecieved
         AddHandler _ws.Opened, AddressOf wsOpened
+        AddHandler _ws.Closed, AddressOf wsClosed
         _ws.Open()
         TimerBeat.Enabled = True
 

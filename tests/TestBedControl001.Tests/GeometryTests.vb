@@ -115,17 +115,20 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub PointInPolygonOverAJFLFileAndItsIndex()
+        ' A run folder's D: drive, as the program names its files (D:\GIS\...).
         Dim sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "geom" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(sDir)
+        Dim sOldDir As String = Environment.CurrentDirectory
+        IO.Directory.CreateDirectory(IO.Path.Combine(sDir, "D:", "GIS"))
+        Environment.CurrentDirectory = sDir
         Try
             Dim sA As String = "{""ID"":""A"",""_GEOM"":""POLYGON(0 0,10 0,10 10,0 10)"",""_EXTENTS"":""RECTANGLE(0 0,10 10)""}"
             Dim sB As String = "{""ID"":""B"",""_GEOM"":""POLYGON(0 0,10 0,10 10,0 10)""}"
             Dim sC As String = "{""ID"":""C"",""_GEOM"":""LINESTRING(0 0,10 0,10 10,0 10)""}"
-            Dim sJFL As String = IO.Path.Combine(sDir, "ZONE.JFL")
-            IO.File.WriteAllLines(sJFL, {sA, sB, sC})
+            IO.File.WriteAllLines(IO.Path.Combine(sDir, "D:", "GIS", "ZONE.JFL"), {sA, sB, sC})
             ' Index: name, X and Y of one corner, X and Y of the other, field 4 the smaller Y.
-            Dim sINX As String = IO.Path.Combine(sDir, "ZONES.INX")
-            IO.File.WriteAllText(sINX, "ZONE,0,10,6,0" & Environment.NewLine)
+            IO.File.WriteAllText(IO.Path.Combine(sDir, "D:", "GIS", "ZONES.INX"), "ZONE,0,10,6,0" & Environment.NewLine)
+            Dim sJFL As String = "D:\GIS\ZONE.JFL"
+            Dim sINX As String = "D:\GIS\ZONES.INX"
             Dim nl As String = Environment.NewLine
             ' Lines are never tested; the edge point fails the strict extents but passes the polygon.
             Assert.Equal(sA & nl & sB & nl, PointInPolygon(sJFL, New dPT3d(5, 5, 0)))
@@ -139,6 +142,7 @@ Public Class GeometryTests
             Assert.Equal("", PointInPolygonGroup(sINX, New dPT3d(8, 5, 0)))
             Assert.Equal("", PointInPolygonGroup(sINX & ".none", New dPT3d(5, 5, 0)))
         Finally
+            Environment.CurrentDirectory = sOldDir
             IO.Directory.Delete(sDir, True)
         End Try
     End Sub

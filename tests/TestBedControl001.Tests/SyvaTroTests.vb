@@ -201,6 +201,8 @@ Public Class SyvaTroTests
         WaitFor(Function() Ctl("btnListen").Text = "Listening", "Listening")
         SendShot(Launch("A1"), Traj("A1"), Traj("A1"))
         WaitFor(Function() Ctl("lblCarry").Text = "109" AndAlso TrajectoryFiles().Length = 2, "shot A1")
+        ' The launch message's BallSpeed ends its object: 60 m/s is 134 mph.
+        Assert.Equal("134", Ctl("lblLaunchSpeed").Text)
         SendShot(Launch("A2"))
         WaitFor(Function() TrajectoryFiles().Length = 0, "files cleared")
         WaitFor(Function() Ctl("lblDist").Text = "" AndAlso Ctl("lblCarry").Text = "" AndAlso Ctl("txtProgress").Text = "", "readouts cleared")
@@ -271,6 +273,15 @@ Public Class SyvaTroTests
         StartServer()
         Instruct("INIT")
         WaitFor(Function() Ctl("btnListen").Text = "Listening", "Listening after INIT")
+        ' The server goes away and comes back; INIT opens a new connection.
+        StopServer()
+        Pump(1500)
+        SyncLock _sbServer
+            _sbServer.Clear()
+        End SyncLock
+        StartServer()
+        Instruct("INIT")
+        WaitFor(Function() ServerLog().Contains("subscribed"), "subscribed again after INIT")
     End Sub
 
     <Fact>
