@@ -1996,7 +1996,6 @@ class UnigineApp {
     }
 
     static void PrepareArc(string sArcDefinition) {
-        bool bNewNodes = false;
         Editor editor = Editor.get();
         // The definition is "arc=x,y,z|x,y,z|…" in local units. Points with fewer than three
         // fields are skipped, but they still advance the node index.
@@ -2015,7 +2014,6 @@ class UnigineApp {
         // existing nodes and add nodes for the points beyond them.
         if (myArc.MyForeSightNodes == null) {
             myArc.MyForeSightNodes = new List<NodeReference>();
-            bNewNodes = true;
         }
         string[] points = parts[1].Split('|');
         int iNode = 0;
@@ -2051,7 +2049,7 @@ class UnigineApp {
                 float lx = pelrito.pelritoUtils.ToFloat(f[0]);
                 float ly = pelrito.pelritoUtils.ToFloat(f[1]);
                 float lz = pelrito.pelritoUtils.ToFloat(f[2]);
-                if (bNewNodes || iNode >= myArc.MyForeSightNodes.Count) {
+                if (iNode >= myArc.MyForeSightNodes.Count) {
                     myArc.MyForeSightNodes.Add(AddCylinderNode(editor, lx, ly, lz, "Cylinder" + (iArc + 1).ToString() + ".node", "Flt" + iArc.ToString() + "-" + iNode.ToString(), true, true));
                     if (nParent != null) {
                         myArc.MyForeSightNodes[iNode].setParent(nParent);
