@@ -88,10 +88,11 @@ namespace Editor_x64
         /// <summary>
         /// The sParams of the codes that the game and Syvatro windows share, in the format of the
         /// host function each reaches: player arcs count from 0, ball, billboard and arc-colour
-        /// nodes from 1.
+        /// nodes from 1. The value box goes as a number, an empty box as 0.
         /// </summary>
         internal static string GameParams(int iCode, bool bOn, int iPlayer, string sShortName, string sPoints, string sValue, Color c, string sHole)
         {
+            sValue = pelritoUtils.ToDouble(sValue).ToString(CultureInfo.InvariantCulture);
             string[] last = sPoints.Substring(sPoints.LastIndexOf('|') + 1).Split(',');
             string sXY = last.Length > 1 ? last[0] + "," + last[1] : "0,0";
             string sNode = (iPlayer + 1).ToString();
@@ -126,7 +127,7 @@ namespace Editor_x64
             int iCode = pelritoUtils.ToInt(c.Tag);
             int iPlayer = cboPlayer.SelectedIndex;
             string sShortName = iPlayer < 0 ? "" : DB.GetPlayerShortName(_lstPlayerIDs[iPlayer]);
-            RaiseGameEvent(iCode, GameParams(iCode, bOn, iPlayer, sShortName, PointsDef(txtPoints.Text), pelritoUtils.ToDouble(txtValue.Text).ToString(CultureInfo.InvariantCulture), pnlColor.BackColor, cboHole.Text));
+            RaiseGameEvent(iCode, GameParams(iCode, bOn, iPlayer, sShortName, PointsDef(txtPoints.Text), txtValue.Text, pnlColor.BackColor, cboHole.Text));
         }
 
         private void pnlColor_Click(object sender, EventArgs e)

@@ -97,7 +97,6 @@ namespace Editor_x64
             {
                 case 3: return (bOn ? "ON," : "OFF,") + "0";
                 case 19: return nudArc.Value + "," + pnlColor.BackColor.ToArgb();
-                case 20: return pelritoUtils.ToDouble(txtValue.Text).ToString(CultureInfo.InvariantCulture);
                 case 24: case 26: return bOn ? "ON," + txtPoint.Text : "OFF";
                 case 27: return bOn ? "PRO" : "STANDARD";
                 case 28: return c == btnAutoHide ? "AUTOHIDE" : (bOn ? "SHOW" : "HIDE");
@@ -110,7 +109,7 @@ namespace Editor_x64
                 sPoints = string.Join("|", TrajectoryLines(SelectedTrajectory())[0].Split('|').Select(s => string.Join(",", s.Split(',').Skip(2))));
             int iPlayer = cboPlayer.SelectedIndex;
             string sShortName = iPlayer < 0 ? "" : DB.GetPlayerShortName(_lstPlayerIDs[iPlayer]);
-            return frmGame.GameParams(iCode, bOn, iPlayer, sShortName, sPoints, pelritoUtils.ToDouble(txtValue.Text).ToString(CultureInfo.InvariantCulture), pnlColor.BackColor, cboHole.Text);
+            return frmGame.GameParams(iCode, bOn, iPlayer, sShortName, sPoints, txtValue.Text, pnlColor.BackColor, cboHole.Text);
         }
 
         private void RaiseSyvaTroCode(Control c, bool bOn)
