@@ -1547,7 +1547,7 @@ class UnigineApp {
 
     static bool GetPNGsize(string sPNG, ref int iWid, ref int iHgt) {
         try {
-            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(TestBedControl.pelritoUtils.NativePath(sPNG));
+            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(pelrito.pelritoUtils.NativePath(sPNG));
             iWid = myimg.Width;
             iHgt = myimg.Height;
         } catch {

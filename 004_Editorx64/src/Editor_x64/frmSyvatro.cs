@@ -64,7 +64,7 @@ namespace Editor_x64
         private List<string> TrajectoryFiles()
         {
             if (!Directory.Exists(_sSyvaTroFolder)) return new List<string>();
-            return Directory.GetFiles(_sSyvaTroFolder, "*.TXT").Select(s => Path.GetFileName(s.Replace('\\', '/')))
+            return Directory.GetFiles(_sSyvaTroFolder, "*.TXT").Select(s => Path.GetFileName(pelritoUtils.NativePath(s)))
                 .Where(s => Regex.IsMatch(s, @"^\d+[A-Z]?\.TXT$", RegexOptions.IgnoreCase))
                 .OrderBy(s => pelritoUtils.ToInt(Regex.Match(s, @"^\d+").Value)).ThenBy(s => s).ToList();
         }
@@ -143,7 +143,7 @@ namespace Editor_x64
             if (Directory.Exists(sHistory))
             {
                 foreach (string sFile in Directory.GetFiles(sHistory).Where(s => s.EndsWith(".history")))
-                    lstHistory.Items.Add(Path.GetFileName(sFile.Replace('\\', '/')));
+                    lstHistory.Items.Add(Path.GetFileName(pelritoUtils.NativePath(sFile)));
             }
         }
 

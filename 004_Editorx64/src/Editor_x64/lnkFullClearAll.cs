@@ -33,13 +33,13 @@ namespace Editor_x64
             _lstPlayerIDs = frmGame.FillPlayers(sDataFolder, cboPlayer);
             cboGroup.Items.Clear();
             foreach (string sLib in Directory.GetFiles(sDataFolder, "*.putlib"))
-                cboGroup.Items.Add(Path.GetFileNameWithoutExtension(sLib.Replace('\\', '/')));
+                cboGroup.Items.Add(Path.GetFileNameWithoutExtension(pelritoUtils.NativePath(sLib)));
             if (cboGroup.Items.Count > 0) cboGroup.SelectedIndex = 0;
             cboHole.Items.Clear();
             if (Directory.Exists(_sPuttsFolder))
             {
-                foreach (string sDir in Directory.GetDirectories(_sPuttsFolder, "Hole *").OrderBy(s => pelritoUtils.ToInt(Path.GetFileName(s.Replace('\\', '/')).Substring(5))))
-                    cboHole.Items.Add(Path.GetFileName(sDir.Replace('\\', '/')).Substring(5));
+                foreach (string sDir in Directory.GetDirectories(_sPuttsFolder, "Hole *").OrderBy(s => pelritoUtils.ToInt(Path.GetFileName(pelritoUtils.NativePath(s)).Substring(5))))
+                    cboHole.Items.Add(Path.GetFileName(pelritoUtils.NativePath(sDir)).Substring(5));
             }
             // Choosing the hole sends it to the host as the putt hole number (code 42).
             if (cboHole.Items.Count > 0) cboHole.SelectedIndex = 0;
@@ -109,7 +109,7 @@ namespace Editor_x64
                 case 2: case 4: case 40: case 51: return sOnOff;
                 case 3:
                     string[] sTracks = Directory.GetFiles(_sDataFolder + @"\Tracks", "*.track");
-                    return sTracks.Length == 0 ? "" : Path.GetFileName(sTracks[new Random().Next(sTracks.Length)].Replace('\\', '/'));
+                    return sTracks.Length == 0 ? "" : Path.GetFileName(pelritoUtils.NativePath(sTracks[new Random().Next(sTracks.Length)]));
                 case 6: return "0," + sOnOff;
                 case 7: return cboPlayer.SelectedIndex + "," + DB.GetPlayerShortName(_lstPlayerIDs[cboPlayer.SelectedIndex]) + "," + PuttXY(false);
                 case 8: return (cboPlayer.SelectedIndex + 1) + "," + sOnOff;
@@ -153,8 +153,8 @@ namespace Editor_x64
             cboPutt2.Items.Clear();
             foreach (string sFile in Directory.GetFiles(_sPuttsFolder + @"\Hole " + cboHole.Text, "*.csv").OrderBy(s => s))
             {
-                lstPutts.Items.Add(Path.GetFileName(sFile.Replace('\\', '/')));
-                cboPutt2.Items.Add(Path.GetFileName(sFile.Replace('\\', '/')));
+                lstPutts.Items.Add(Path.GetFileName(pelritoUtils.NativePath(sFile)));
+                cboPutt2.Items.Add(Path.GetFileName(pelritoUtils.NativePath(sFile)));
             }
             if (lstPutts.Items.Count > 0) lstPutts.SelectedIndex = 0;
             if (cboPutt2.Items.Count > 0) cboPutt2.SelectedIndex = cboPutt2.Items.Count - 1;

@@ -28,6 +28,7 @@ namespace pelrito
         }
 
         public static string getAppPath() { return TestBedControl.pelritoUtils.getAppPath(); }
+        public static string NativePath(string sPath) { return TestBedControl.pelritoUtils.NativePath(sPath); }
 
         public static double GetBearing(double x1, double y1, double x2, double y2) { return pelritoMaths.GetBearing(x1, y1, x2, y2); }
         public static double GetDist(double x1, double y1, double x2, double y2) { return pelritoMaths.GetDist(x1, y1, x2, y2); }
