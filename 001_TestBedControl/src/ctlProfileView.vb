@@ -223,7 +223,7 @@ Public Class ctlProfileView
             HighlightProfile(g, _listProfileZ.Count, Color.White, _iBallHeight, 0)
         End If
 
-        If _bmpFlag IsNot Nothing Then
+        If _bmpFlag IsNot Nothing AndAlso _ProfilePix.Count > 0 Then
             ' The flag is placed relative to the last profile point. Its bottom sits _iFlagOffset
             ' pixels above that point.
             _iFlagX = _ProfilePix(_ProfilePix.Count - 1).X - _bmpFlag.Width
@@ -505,6 +505,8 @@ Public Class ctlProfileView
         Dim sPart() As String
         Dim sParts() As String
 
+        ' An empty definition (no putt loaded yet) keeps the profile already shown.
+        If sPuttDefinition = "" Then Return
         ' The range is reset so Analysis works from this putt's heights only.
         _listProfileZ.Clear()
         _dMin = 999

@@ -85,6 +85,8 @@ Partial Public Class ctlSyvaTro
     End Function
 
     Private Sub SaveCompleteHistory(ByVal sMsg As String)
+        ' The tee boxes are read below, so a call from the socket's thread moves onto the UI thread.
+        If InvokeRequired Then Invoke(New Action(Of String)(AddressOf SaveCompleteHistory), sMsg) : Exit Sub
         Dim sShotID As String = SimpleExtract("""Id""", sMsg)
 
         If sShotID = "" Then Exit Sub
@@ -192,9 +194,9 @@ Partial Public Class ctlSyvaTro
         Dim sb As New Text.StringBuilder
         Dim iCnt As Integer = 0
 
-        ' Each segment between samples is split into five steps starting at its first point. So n
-        ' samples give 5*(n-1) rows, the final sample is not written, and fewer than two samples
-        ' give no rows. Example: 3 samples give 10 rows.
+        ' Each segment between samples is split into five steps starting at its first point, and
+        ' the final sample (the landing point) ends the rows. So n samples give 5*(n-1)+1 rows, and
+        ' fewer than two samples give no rows. Example: 3 samples give 11 rows.
         For iPart = 1 To lstLocs.Count - 1
             Dim dBrg As Double = pelritoMaths.GetBearing(lstLocs(iPart - 1).dPT.X, lstLocs(iPart - 1).dPT.Y, lstLocs(iPart).dPT.X, lstLocs(iPart).dPT.Y)
             Dim dDist As Double = pelritoMaths.GetDist(lstLocs(iPart - 1).dPT.X, lstLocs(iPart - 1).dPT.Y, lstLocs(iPart).dPT.X, lstLocs(iPart).dPT.Y)
@@ -218,6 +220,7 @@ Partial Public Class ctlSyvaTro
                 iCnt += 1
             Next
         Next
+        If lstLocs.Count > 1 Then sb.Append(iCnt.ToString & "," & lstLocs.Last.dTime.ToString("0.000") & "," & lstLocs.Last.dPT.asXYZ & "|")
         ' Rows are joined by "|" with the trailing one trimmed, and the launch speed text follows
         ' on the second line.
         Dim sOutput As String = sb.ToString.Trim(New Char() {"|"c}) & Environment.NewLine & lblLaunchSpeed.Text & ","
@@ -364,12 +367,14 @@ Partial Public Class ctlSyvaTro
     End Sub
     ' A dropped connection lets StartListening open a new one.
     Private Sub wsClosed(sender As Object, e As EventArgs)
-        _bIsOpen = False
+        If sender Is _ws Then _bIsOpen = False
     End Sub
     Private Sub StartListening()
         ' INIT reaches here again; while _bIsOpen is True, no second socket or handler set is
         ' made.
         If Not _bIsOpen Then 'start connection .. restart connection
+            ' A socket that is still connecting, or has dropped, is closed before its replacement.
+            If _ws IsNot Nothing Then _ws.Close()
             _ws = New WebSocket(_sServer)
 
             AddHandler _ws.MessageReceived, AddressOf wsMessageRecieved

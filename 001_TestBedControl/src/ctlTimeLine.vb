@@ -31,7 +31,7 @@ Public Class ctlTimeLine
     Private _iGraphOriginX As Integer = 10
     Private _iGraphOriginY As Integer = 20
 
-    Private _MyTimeLineEntries As List(Of clsTimeLineEntry) = Nothing
+    Private _MyTimeLineEntries As New List(Of clsTimeLineEntry)
     Private _iDraggingInx As Integer = -1
     ''' <summary>
     ''' 1 writes and reads "KF" lines and may re-space timings. 2 uses "TL" lines and removes "TEMP"
@@ -88,8 +88,6 @@ Public Class ctlTimeLine
 
         Dim oPT As Point = getMouseLoc()
 
-        MsgBox(oPT.X)
-
         Dim dPlaceInGraph As Double = (oPT.X - _iGraphOriginX) / dInBoxWidth
 
         AddTimeLineEntry(dPlaceInGraph, "Nx,nY,nZ")
@@ -139,16 +137,18 @@ Public Class ctlTimeLine
         Dim oOriginPT As Point = New Point(_iGraphOriginX, _iGraphOriginY)
         Dim dInBoxWidth As Double = picGraph.Width - _iGraphOriginX * 2
         Dim oEndPT As Point = New Point(_iGraphOriginX + dInBoxWidth, _iGraphOriginY)
+        Dim oPen As New Pen(Color.DarkGray, 2)
 
-        oGraph.DrawLine(New Pen(Color.DarkGray, 2), oOriginPT, oEndPT)
+        oGraph.DrawLine(oPen, oOriginPT, oEndPT)
 
         Dim iTimeTickCount As Integer = 10
         ' Draws eleven ticks, at each tenth of the timeline including both ends.
         For iCount As Integer = 0 To iTimeTickCount
             Dim oTickPT As Point = New Point(_iGraphOriginX + iCount * (dInBoxWidth / 10), _iGraphOriginY)
 
-            oGraph.DrawLine(New Pen(Color.DarkGray, 2), oTickPT.X, oTickPT.Y - 4, oTickPT.X, oTickPT.Y + 4)
+            oGraph.DrawLine(oPen, oTickPT.X, oTickPT.Y - 4, oTickPT.X, oTickPT.Y + 4)
         Next
+        oPen.Dispose()
 
         If _MyTimeLineEntries IsNot Nothing Then
             Dim iWidth As Integer = 6
@@ -158,7 +158,7 @@ Public Class ctlTimeLine
                 Dim oPt As Point = New Point(_iGraphOriginX + oEntry.dTimeFraction * (dInBoxWidth), _iGraphOriginY)
                 Dim oRect As New Rectangle(oPt.X - iWidth / 2, oPt.Y - iHeight / 2, iWidth, iHeight)
                 oGraph.FillRectangle(Brushes.Azure, oRect)
-                oGraph.DrawRectangle(New Pen(Color.Black), oRect)
+                oGraph.DrawRectangle(Pens.Black, oRect)
             Next
 
 
@@ -171,9 +171,10 @@ Public Class ctlTimeLine
         If lblID.Text <> "" Then
             Dim iResult As MsgBoxResult = MsgBox("Delete Inx:" & lblID.Text, MsgBoxStyle.YesNo)
             If iResult = MsgBoxResult.Yes Then
-                ' The index comes from the last MouseDown selection.
+                ' The index comes from the last MouseDown selection; it is cleared once used.
                 Dim iInx As Integer = ToInt(lblID.Text)
-                _MyTimeLineEntries.RemoveAt(iInx)
+                If iInx < _MyTimeLineEntries.Count Then _MyTimeLineEntries.RemoveAt(iInx)
+                lblID.Text = ""
             End If
             picGraph.Refresh()
         End If
@@ -189,7 +190,7 @@ Public Class ctlTimeLine
         End If
         For Each oEntry As clsTimeLineEntry In _MyTimeLineEntries
             ' Fractions are written rounded to two decimals, so 0.4567 restores as 0.46.
-            Dim sThisLine As String = sKeyFromat & "," & oEntry.dTimeFraction.ToString("0.00") & "," & oEntry.sSetting
+            Dim sThisLine As String = sKeyFromat & "," & oEntry.dTimeFraction.ToString("0.00", CultureInfo.InvariantCulture) & "," & oEntry.sSetting
             sReturn &= sThisLine & Environment.NewLine
         Next
         Return sReturn
@@ -201,6 +202,7 @@ Public Class ctlTimeLine
         If _MyTimeLineEntries IsNot Nothing Then
             _MyTimeLineEntries.Clear()
         End If
+        lblID.Text = ""
 
         For Each sLine As String In lsLines
             ' Only lines whose prefix matches the mode are read. GenCSV writes "TL" for every mode
@@ -243,7 +245,7 @@ Public Class ctlTimeLine
         itdy = -1 * itdx
         iddY = -1 * iddX
 
-        Return " handles=""" & itdx.ToString("0.000000") & " " & iddX.ToString("0.000000") & " " & itdy.ToString("0.000000") & " " & iddY.ToString("0.000000") & """"
+        Return " handles=""" & itdx.ToString("0.000000", CultureInfo.InvariantCulture) & " " & iddX.ToString("0.000000", CultureInfo.InvariantCulture) & " " & itdy.ToString("0.000000", CultureInfo.InvariantCulture) & " " & iddY.ToString("0.000000", CultureInfo.InvariantCulture) & """"
     End Function
 
     Public Function GenXML() As String
@@ -264,7 +266,7 @@ Public Class ctlTimeLine
                 itype = 4
                 shandles = GenHandles(iCount, 0)
             End If
-            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString & """ type=""" & itype & """" & shandles & ">" & getCSVField(0, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
+            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & itype & """" & shandles & ">" & getCSVField(0, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
             iCount += 1
         Next
         sReturn &= "</keys_x>" & Environment.NewLine
@@ -280,7 +282,7 @@ Public Class ctlTimeLine
                 itype = 4
                 shandles = GenHandles(iCount, 1)
             End If
-            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString & """ type=""" & itype & """" & shandles & ">" & getCSVField(1, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
+            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & itype & """" & shandles & ">" & getCSVField(1, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
             iCount += 1
         Next
         sReturn &= "</keys_y>" & Environment.NewLine
@@ -297,7 +299,7 @@ Public Class ctlTimeLine
                 itype = 4
                 shandles = GenHandles(iCount, 2)
             End If
-            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString & """ type=""" & itype & """" & shandles & ">" & getCSVField(2, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
+            sReturn &= "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & itype & """" & shandles & ">" & getCSVField(2, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
             iCount += 1
         Next
         sReturn &= "</keys_z>" & Environment.NewLine
@@ -322,7 +324,7 @@ Public Class ctlTimeLine
     ''' <summary>
     ''' Sets each fraction to the cumulative 3D path length up to that entry divided by the total.
     ''' For example, segment lengths 30 then 10 give 0, 0.75 and 1.0. If all positions coincide the
-    ''' total is 0, and the Double division yields NaN.
+    ''' total is 0 and the fractions are left as they are.
     ''' </summary>
     Private Sub ReorgTimings()
         Dim dTotaldistance As Double = 0
@@ -339,6 +341,7 @@ Public Class ctlTimeLine
             dTotaldistance += GetDist3d(dX1, dY1, dZ1, dX2, dY2, dZ2)
 
         Next
+        If dTotaldistance = 0 Then Exit Sub
 
         Dim dMovingDistance As Double = 0
         _MyTimeLineEntries(0).dTimeFraction = 0
@@ -492,7 +495,7 @@ Public Class ctlTimeLine
 
         ToLocal(dReturnX, dReturnY, dReturnL_X, dReturnL_Y)
 
-        Return dReturnL_X.ToString("0.000") & "," & dReturnL_Y.ToString("0.000") & "," & dReturnZ.ToString("0.000")
+        Return dReturnL_X.ToString("0.000", CultureInfo.InvariantCulture) & "," & dReturnL_Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & dReturnZ.ToString("0.000", CultureInfo.InvariantCulture)
 
     End Function
 
@@ -534,6 +537,7 @@ Public Class ctlTimeLine
     Private Sub lnkSetEnd_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkSetEnd.LinkClicked
         Dim sHoleNum As String = ""
         Dim sToPinXY As String = SelectHoleXYZ("Select Camera End location", "PIN", sHoleNum)
+        If sToPinXY = "" Then Exit Sub
 
         Dim sTEEXYZ As String = GetHoleXYZ(_sCourseFolder & "\RAWDATA\LiveData\HolesAndTees.CSV", sHoleNum, "TEE")
         Dim dTeeX As Double = getCSVFieldN(0, sTEEXYZ, ",")
@@ -561,7 +565,7 @@ Public Class ctlTimeLine
         ' 62.5, 65. The fifth bearing is a full turn from the first.
         For iInx As Integer = 0 To iKeyframecount
             BrgDistCalc2D(dTopinX, dTopinY, dEndBearing, dEndCloseness, dEndLocX, dEndLocY)
-            Dim sSettings As String = dEndLocX.ToString("0.000") & "," & dEndLocY.ToString("0.000") & "," & dEndLocZ.ToString("0.000")
+            Dim sSettings As String = dEndLocX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dEndLocY.ToString("0.000", CultureInfo.InvariantCulture) & "," & dEndLocZ.ToString("0.000", CultureInfo.InvariantCulture)
             AddTimeLineEntry(dStartAt + Convert.ToDouble(iInx) * dTimeslot, sSettings)
 
             'Update loc
@@ -603,12 +607,13 @@ Public Class ctlTimeLine
 
         'Clear current data
         If _MyTimeLineEntries IsNot Nothing Then _MyTimeLineEntries.Clear()
+        lblID.Text = ""
 
         If _iTimeLineMode = 1 Then
             'Create start of timeline
             Dim oCentrePT As dPT3d = New dPT3d((oEndF.X + oStartF.X) / 2, (oEndF.Y + oStartF.Y) / 2, oEndF.Z + 50)
-            Dim sCENTREPT As String = oCentrePT.X.ToString("0.000") & "," & oCentrePT.Y.ToString("0.000") & "," & oCentrePT.Z.ToString("0.000")
-            Dim sYAWPT As String = oEndT.X.ToString("0.000") & "," & oEndT.Y.ToString("0.000") & "," & (oEndT.Z + dDefaultViewerDist).ToString("0.000")
+            Dim sCENTREPT As String = oCentrePT.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & oCentrePT.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & oCentrePT.Z.ToString("0.000", CultureInfo.InvariantCulture)
+            Dim sYAWPT As String = oEndT.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & oEndT.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & (oEndT.Z + dDefaultViewerDist).ToString("0.000", CultureInfo.InvariantCulture)
 
             AddTimeLineEntry(0, sTeeXYZ & ",Smooth")
             AddTimeLineEntry(0.4, sCENTREPT & ",Smooth")
@@ -626,7 +631,7 @@ Public Class ctlTimeLine
 
                 Dim dTimeValue As Double = ToDouble(iPath) / ToDouble(idefaultPaths)
 
-                Dim sThisPT As String = dToX.ToString("0.000") & "," & dToY.ToString("0.000") & "," & (oStartF.Z + dDefaultViewerDist).ToString("0.000") & ",Smooth"
+                Dim sThisPT As String = dToX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dToY.ToString("0.000", CultureInfo.InvariantCulture) & "," & (oStartF.Z + dDefaultViewerDist).ToString("0.000", CultureInfo.InvariantCulture) & ",Smooth"
                 AddTimeLineEntry(999, sThisPT)
             Next
 
@@ -635,7 +640,7 @@ Public Class ctlTimeLine
 
         'Viewer mode is a picture so only two set points required
         Dim oCentrePT2 As dPT3d = New dPT3d((oEndF.X + oStartF.X) / 2, (oEndF.Y + oStartF.Y) / 2, oEndF.Z + 2)
-        Dim sCENTREPT2 As String = oCentrePT2.X.ToString("0.000") & "," & oCentrePT2.Y.ToString("0.000") & "," & oCentrePT2.Z.ToString("0.000")
+        Dim sCENTREPT2 As String = oCentrePT2.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & oCentrePT2.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & oCentrePT2.Z.ToString("0.000", CultureInfo.InvariantCulture)
 
         AddTimeLineEntry(0, sCENTREPT2 & ",Smooth")
         ' Two identical points hold the camera still from 0 to 0.2 before it moves to the pin by

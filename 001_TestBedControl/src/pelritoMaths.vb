@@ -516,6 +516,7 @@ Public Class pelritoMaths
             End If
 
         Loop
+        objReader.Close()
         Return sRes
     End Function
 
@@ -587,8 +588,7 @@ Public Class pelritoMaths
             dTotalDist = 0
             Dim imc As Integer = -1
             Dim d As Double
-            ' Starts at 1, so the first vertex is never chosen as nearest.
-            For n = 1 To pts.Count - 1
+            For n = 0 To pts.Count - 1
                 d = GetDist(pt.X, pt.Y, pts(n).X, pts(n).Y)
                 If d < mindist Then
                     mindist = d

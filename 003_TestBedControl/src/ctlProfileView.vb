@@ -216,7 +216,7 @@ Public Class ctlProfileView
             HighlightProfile(g, _listProfileZ.Count, Color.White, _iBallHeight, 0)
         End If
 
-        If _bmpFlag Is Nothing = False Then
+        If _bmpFlag Is Nothing = False AndAlso _ProfilePix.Count > 0 Then
             ' _iFlagX is one flag width left of the last profile point and is also the furthest
             ' right the ball may go. The flag image itself sits a further flag width plus 6 px to
             ' the left, with its bottom _iFlagOffset px above the end of the surface.
@@ -469,6 +469,8 @@ Public Class ctlProfileView
 
     Public Sub myLoad(ByVal sPuttDefinition As String)
         ' convert the putt definition into _profile
+        ' An empty definition (no putt loaded yet) keeps the profile already shown.
+        If sPuttDefinition = "" Then Return
 
         _listProfileZ.Clear()
         ' Min and max start inverted so that Analysis, which only widens them, takes both from the

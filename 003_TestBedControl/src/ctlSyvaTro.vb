@@ -72,6 +72,8 @@ Public Class ctlSyvaTro
 
     End Function
     Private Sub SaveCompleteHistory(ByVal sMsg As String)
+        ' The tee boxes are read below, so a call from the socket's thread moves onto the UI thread.
+        If InvokeRequired Then Invoke(New Action(Of String)(AddressOf SaveCompleteHistory), sMsg) : Exit Sub
 
         Dim sId As String = SimpleExtract("""Id""", sMsg)
         If sId = "" Then Exit Sub
@@ -200,6 +202,8 @@ Public Class ctlSyvaTro
                 iNum += 1
             Next
         Next
+        ' The final sample, the landing point, ends the rows.
+        If lstLocs.Count > 1 Then sb.Append(iNum.ToString & "," & lstLocs.Last.dTime.ToString("0.000") & "," & lstLocs.Last.dPT.asXYZ & "|")
 
         ' The second line holds the launch speed in mph followed by a comma.
         Dim sRes As String = sb.ToString.Trim("|"c) & Environment.NewLine & lblLaunchSpeed.Text & ","
@@ -345,11 +349,13 @@ Public Class ctlSyvaTro
     End Sub
     ' A dropped connection lets StartListening open a new one.
     Private Sub wsClosed(ByVal sender As Object, ByVal e As System.EventArgs)
-        _bIsOpen = False
+        If sender Is _ws Then _bIsOpen = False
     End Sub
     Private Sub StartListening()
         ' _bIsOpen is set when the socket reports Opened and cleared when it reports Closed.
         If _bIsOpen Then Exit Sub
+        ' A socket that is still connecting, or has dropped, is closed before its replacement.
+        If _ws IsNot Nothing Then _ws.Close()
 
         _ws = New WebSocket4Net.WebSocket(_sServer, "", Nothing, Nothing, "", "", WebSocketVersion.None, Nothing)
         AddHandler _ws.MessageReceived, AddressOf wsMessageRecieved

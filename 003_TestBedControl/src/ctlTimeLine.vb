@@ -31,7 +31,7 @@ Public Class ctlTimeLine
     Private _iGraphOriginX As Integer = 10
     Private _iGraphOriginY As Integer = 20
 
-    Private _MyTimeLineEntries As List(Of clsTimeLineEntry) = Nothing
+    Private _MyTimeLineEntries As New List(Of clsTimeLineEntry)
     Private _iDraggingInx As Integer = -1
     ''' <summary>
     ''' 1 uses the KF prefix and reorders on append; 2 uses TL and drops TEMP entries after export.
@@ -81,7 +81,6 @@ Public Class ctlTimeLine
         ' ADD NEW  STIMING
         Dim iWidth As Integer = picGraph.Width - (_iGraphOriginX * 2)
         Dim loc As Point = getMouseLoc()
-        MsgBox(loc.X)
         ' Not clamped, so a click in the margin can give a slightly negative or above-1 fraction.
         ' At width 575 it never exceeds 9, so it never triggers the append sentinel.
         Dim dFrac As Double = (loc.X - _iGraphOriginX) / iWidth
@@ -137,13 +136,15 @@ Public Class ctlTimeLine
         Dim loc1 As Point = New Point(_iGraphOriginX, _iGraphOriginY)
         Dim iWidth As Integer = picGraph.Width - (_iGraphOriginX * 2)
         Dim loc2 As Point = New Point(_iGraphOriginX + iWidth, _iGraphOriginY)
+        Dim penTick As New Pen(Color.DarkGray, 2)
 
-        g.DrawLine(New Pen(Color.DarkGray, 2), loc1, loc2)
+        g.DrawLine(penTick, loc1, loc2)
         ' Eleven ticks mark each tenth from 0 to 1.
         For iTick As Integer = 0 To 10
             Dim locT As Point = New Point(_iGraphOriginX + iTick * iWidth / 10, _iGraphOriginY)
-            g.DrawLine(New Pen(Color.DarkGray, 2), locT.X, locT.Y - 4, locT.X, locT.Y + 4)
+            g.DrawLine(penTick, locT.X, locT.Y - 4, locT.X, locT.Y + 4)
         Next
+        penTick.Dispose()
         If _MyTimeLineEntries Is Nothing Then Return
 
         Dim iEntrywidth As Integer = 6
@@ -152,7 +153,7 @@ Public Class ctlTimeLine
             Dim loc As Point = New Point(_iGraphOriginX + temp.dTimeFraction * iWidth, _iGraphOriginY)
             Dim rec As Rectangle = New Rectangle(loc.X - iEntrywidth / 2, loc.Y - iEntryHeight / 2, iEntrywidth, iEntryHeight)
             g.FillRectangle(Brushes.Azure, rec)
-            g.DrawRectangle(New Pen(Color.Black), rec)
+            g.DrawRectangle(Pens.Black, rec)
 
         Next
     End Sub
@@ -161,8 +162,9 @@ Public Class ctlTimeLine
         If lblID.Text = "" Then Return
         If MsgBox("Delete Inx:" & lblID.Text, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             Dim inx As Integer = pelritoUtils.ToInt(lblID.Text)
-            ' RemoveAt shifts every later entry down one index.
-            _MyTimeLineEntries.RemoveAt(inx)
+            ' RemoveAt shifts every later entry down one index, so the used index is cleared.
+            If inx < _MyTimeLineEntries.Count Then _MyTimeLineEntries.RemoveAt(inx)
+            lblID.Text = ""
         End If
         picGraph.Refresh()
     End Sub
@@ -175,7 +177,7 @@ Public Class ctlTimeLine
         For Each temp As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
             ' Line format is prefix, time to two decimals, then the settings text, so 0.4567 is
             ' saved as 0.46.
-            Dim sLine As String = sPrefix & "," & temp.dTimeFraction.ToString("0.00") & "," & temp.sSetting
+            Dim sLine As String = sPrefix & "," & temp.dTimeFraction.ToString("0.00", CultureInfo.InvariantCulture) & "," & temp.sSetting
             sRawResultCSV = sRawResultCSV & sLine & Environment.NewLine
         Next
         Return sRawResultCSV
@@ -188,6 +190,7 @@ Public Class ctlTimeLine
     Public Sub RestoreFromCSV(sCSV As String)
         Dim rawOriginPatchCSVs As List(Of String) = pelritoUtils.ReadAllLines(sCSV)
         If _MyTimeLineEntries IsNot Nothing Then _MyTimeLineEntries.Clear()
+        lblID.Text = ""
         For Each sLine As String In rawOriginPatchCSVs
             If (_iTimeLineMode = 1 And sLine.StartsWith("KF")) Or (_iTimeLineMode = 2 And sLine.StartsWith("TL")) Then
                 Dim time As Double = getCSVFieldN(1, sLine, ",")
@@ -218,7 +221,7 @@ Public Class ctlTimeLine
         value1 = (value1 - value2) / 2
         htime2 = -htime1
         value2 = -value1
-        Dim sHandles As String = " handles=""" & htime1.ToString("0.000000") & " " & value1.ToString("0.000000") & " " & htime2.ToString("0.000000") & " " & value2.ToString("0.000000") & """"
+        Dim sHandles As String = " handles=""" & htime1.ToString("0.000000", CultureInfo.InvariantCulture) & " " & value1.ToString("0.000000", CultureInfo.InvariantCulture) & " " & htime2.ToString("0.000000", CultureInfo.InvariantCulture) & " " & value2.ToString("0.000000", CultureInfo.InvariantCulture) & """"
         Return sHandles
     End Function
 
@@ -242,7 +245,7 @@ Public Class ctlTimeLine
 
             ' Time is written with full default precision here, while GenCSV keeps only two
             ' decimals.
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString & """ type=""" & iType & """" & sHandles & ">" & getCSVField(0, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(0, temp.sSetting, ",") & "</key>" & Environment.NewLine
 
             iInx += 1
         Next
@@ -256,7 +259,7 @@ Public Class ctlTimeLine
                 iType = 4
                 sHandles = GenHandles(iInx, 1)
             End If
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString & """ type=""" & iType & """" & sHandles & ">" & getCSVField(1, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(1, temp.sSetting, ",") & "</key>" & Environment.NewLine
             iInx += 1
         Next
         sXML = sXML & "</keys_y>" & Environment.NewLine
@@ -270,7 +273,7 @@ Public Class ctlTimeLine
                 iType = 4
                 sHandles = GenHandles(iInx, 2)
             End If
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString & """ type=""" & iType & """" & sHandles & ">" & getCSVField(2, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(2, temp.sSetting, ",") & "</key>" & Environment.NewLine
             iInx += 1
         Next
         sXML = sXML & "</keys_z>" & Environment.NewLine
@@ -293,6 +296,7 @@ Public Class ctlTimeLine
     ''' <summary>
     ''' Spreads times in proportion to cumulative 3D path length along list order. The first entry
     ''' goes to 0 and the last to 1. For example, legs of 30 and 10 give times 0, 0.75 and 1.
+    ''' When every position coincides the times are left as they are.
     ''' eMoveInx is raised for every index except 0.
     ''' </summary>
     Private Sub ReorgTimings()
@@ -309,6 +313,7 @@ Public Class ctlTimeLine
             Dim dDistance As Double = pelritoMaths.GetDist3d(dFromX, dFromY, dFromZ, dToX, dToY, dToZ)
             dTotalDistance += dDistance
         Next
+        If dTotalDistance = 0 Then Return
         Dim dSoFar As Double = 0
         _MyTimeLineEntries(0).dTimeFraction = 0
         For iInx As Integer = 1 To _MyTimeLineEntries.Count - 1
@@ -436,7 +441,7 @@ Public Class ctlTimeLine
         Dim yy As Double = 0
 
         ToLocal(dLat, dLong, xx, yy)
-        sResult = xx.ToString("0.000") & "," & yy.ToString("0.000") & "," & dZ.ToString("0.000")
+        sResult = xx.ToString("0.000", CultureInfo.InvariantCulture) & "," & yy.ToString("0.000", CultureInfo.InvariantCulture) & "," & dZ.ToString("0.000", CultureInfo.InvariantCulture)
         Return sResult
     End Function
 
@@ -476,6 +481,7 @@ Public Class ctlTimeLine
     Private Sub lnkSetEnd_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkSetEnd.LinkClicked
         Dim sHoleNum As String = ""
         Dim sPINCoord As String = SelectHoleXYZ("Select Camera End location", "PIN", sHoleNum)
+        If sPINCoord = "" Then Return
         Dim sTEECoord As String = GetHoleXYZ(_sCourseFolder & "\RAWDATA\LiveData\HolesAndTees.CSV", sHoleNum, "TEE")
 
         Dim dTeeX As Double = getCSVFieldN(0, sTEECoord, ",")
@@ -497,7 +503,7 @@ Public Class ctlTimeLine
         ' from the pin, the bearing turns 90 degrees each step, and Z rises 2.5 from 55 to 65.
         For iInx As Integer = 0 To iTotalSteps
             pelritoMaths.BrgDistCalc2D(dPinX, dPinY, dBrg, dCamDistance, dCamX, dCamy)
-            Dim sCSV = dCamX.ToString("0.000") & "," & dCamy.ToString("0.000") & "," & dCamZ.ToString("0.000")
+            Dim sCSV = dCamX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dCamy.ToString("0.000", CultureInfo.InvariantCulture) & "," & dCamZ.ToString("0.000", CultureInfo.InvariantCulture)
             AddTimeLineEntry(dCamStartFrac + iInx * dCamIncFrac, sCSV)
             dBrg -= pelritoMaths.asRads(360 / iTotalSteps)
             dCamZ += 10 / iTotalSteps
@@ -533,10 +539,11 @@ Public Class ctlTimeLine
         CamStartCoord.Z = PINCoord.Z
 
         If _MyTimeLineEntries IsNot Nothing Then _MyTimeLineEntries.Clear()
+        lblID.Text = ""
         If _iTimeLineMode = 1 Then
             Dim fairwayMiddle As New pelritoMaths.dPT3d((TeeCoord.X + PINCoord.X) / 2, (TeeCoord.Y + PINCoord.Y) / 2, TeeCoord.Z + 50)
-            Dim CamAboveAir As String = fairwayMiddle.X.ToString("0.000") & "," & fairwayMiddle.Y.ToString("0.000") & "," & fairwayMiddle.Z.ToString("0.000")
-            Dim CamStartCSV As String = CamStartCoord.X.ToString("0.000") & "," & CamStartCoord.Y.ToString("0.000") & "," & (CamStartCoord.Z + zOffset).ToString("0.000")
+            Dim CamAboveAir As String = fairwayMiddle.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & fairwayMiddle.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & fairwayMiddle.Z.ToString("0.000", CultureInfo.InvariantCulture)
+            Dim CamStartCSV As String = CamStartCoord.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & CamStartCoord.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & (CamStartCoord.Z + zOffset).ToString("0.000", CultureInfo.InvariantCulture)
             AddTimeLineEntry(0.0, sTEECoord & ",Smooth")
             AddTimeLineEntry(0.4, CamAboveAir & ",Smooth")
             AddTimeLineEntry(0.7, CamStartCSV & ",Smooth")
@@ -551,14 +558,14 @@ Public Class ctlTimeLine
                 dBrg += 2 * Math.PI / pelritoUtils.ToDouble(iSteps)
 
                 Dim dTimeFraction As Double = pelritoUtils.ToDouble(iInx) / pelritoUtils.ToDouble(iSteps)
-                Dim sCSV As String = dTargX.ToString("0.000") & "," & dTargY.ToString("0.000") & "," & (PINCoord.Z + zOffset).ToString("0.000") & ",Smooth"
+                Dim sCSV As String = dTargX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dTargY.ToString("0.000", CultureInfo.InvariantCulture) & "," & (PINCoord.Z + zOffset).ToString("0.000", CultureInfo.InvariantCulture) & ",Smooth"
                 AddTimeLineEntry(999, sCSV)
             Next
         Else
             ' Two identical points at 0 and 0.2 hold the view still before moving to the pin at
             ' 0.25.
             Dim CamAboveAir As New pelritoMaths.dPT3d((TeeCoord.X + PINCoord.X) / 2, (TeeCoord.Y + PINCoord.Y) / 2, TeeCoord.Z + 2)
-            Dim CamAboveAirCSV As String = CamAboveAir.X.ToString("0.000") & "," & CamAboveAir.Y.ToString("0.000") & "," & CamAboveAir.Z.ToString("0.000")
+            Dim CamAboveAirCSV As String = CamAboveAir.X.ToString("0.000", CultureInfo.InvariantCulture) & "," & CamAboveAir.Y.ToString("0.000", CultureInfo.InvariantCulture) & "," & CamAboveAir.Z.ToString("0.000", CultureInfo.InvariantCulture)
             AddTimeLineEntry(0.0, CamAboveAirCSV & ",Smooth")
             AddTimeLineEntry(0.2, CamAboveAirCSV & ",Smooth")
             AddTimeLineEntry(0.25, sPINCoord & ",Smooth")

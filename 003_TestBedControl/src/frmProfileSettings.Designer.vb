@@ -220,7 +220,7 @@ Partial Class frmProfileSettings
         'numPuttSpeed
         '
         Me.numPuttSpeed.DecimalPlaces = 1
-        Me.numPuttSpeed.Increment = New Decimal(New Integer() {1, 0, 0, 131072})
+        Me.numPuttSpeed.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
         Me.numPuttSpeed.Location = New System.Drawing.Point(394, 59)
         Me.numPuttSpeed.Maximum = New Decimal(New Integer() {1000, 0, 0, 0})
         Me.numPuttSpeed.Name = "numPuttSpeed"

@@ -92,6 +92,10 @@ Public Class GeometryTests
         Assert.Equal(10.0, dChn, 9)
         Assert.Equal(Math.Sqrt(8), dOff, 9)
         Assert.False(CalcChainageDownLine(l, New dPT3d(50000, 0, 0), dChn, dOff))
+        ' Before the start the first vertex is the nearest.
+        Assert.True(CalcChainageDownLine(l, New dPT3d(-1, -3, 0), dChn, dOff))
+        Assert.Equal(0.0, dChn, 9)
+        Assert.Equal(Math.Sqrt(10), dOff, 9)
         ' The inverse, extrapolating past either end.
         AssertXY(5, 8, CalcXYDownLine(l, 15, 2))
         AssertXY(15, 10, CalcXYDownLine(l, 25, 0))
@@ -134,6 +138,9 @@ Public Class GeometryTests
             Assert.Equal(sA & nl & sB & nl, PointInPolygon(sJFL, New dPT3d(5, 5, 0)))
             Assert.Equal(sB & nl, PointInPolygon(sJFL, New dPT3d(0, 5, 0)))
             Assert.Equal("", PointInPolygon(sJFL, New dPT3d(20, 5, 0)))
+            ' The file is closed again: it can be opened for writing alone.
+            Using New IO.FileStream(IO.Path.Combine(sDir, "D:", "GIS", "ZONE.JFL"), IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+            End Using
             Assert.Equal("", PointInPolygon(sJFL & ".none", New dPT3d(5, 5, 0)))
             ' Inside the bounding box but not the triangle.
             Assert.False(PointInActualPolygon(New dPT3d(8, 8, 0), Pts("POLYGON(0 0,10 0,0 10)")))
@@ -174,6 +181,7 @@ Public Class GeometryTests
         Assert.Equal("10.000", CalulateGeometryField("CentralNorthing", sLine, "x"))
         Assert.Equal("7.000", CalulateGeometryField("CentralEasting", "POINT(7 8)", "x"))
         Assert.Equal("8.000", CalulateGeometryField("Extent 2 Northing", "POINT(7 8)", "x"))
+        Assert.Equal("8.000", CalulateGeometryField("CentralNorthing", "POINT(7 8)", "x"))
         Assert.Equal("x", CalulateGeometryField("Area", sTri, "x"))
     End Sub
 

@@ -23,6 +23,9 @@ Public Class LibraryTests
     <Fact>
     Public Sub TimeLineRoundTripsThroughCSVInItsMode()
         Dim tl1 As ctlTimeLine = NewTimeLine(1), tl2 As ctlTimeLine = NewTimeLine(2)
+        ' Before any entry the exports are empty.
+        Assert.Equal("", tl2.GenCSV())
+        Assert.DoesNotContain("<key ", tl2.GenXML())
         tl2.AddTimeLineEntry(0.4567, "1,2,3,Smooth")
         Dim sFile As String = IO.Path.Combine(_sRun, "tl.csv")
         IO.File.WriteAllText(sFile, tl2.GenCSV())
@@ -35,6 +38,44 @@ Public Class LibraryTests
         Assert.Equal("0.46 1,2,3,Smooth", d & " " & s)
         ' Mode 1 reads only KF lines.
         Assert.False(tl1.GetTimeLineEntry(0, d, s))
+    End Sub
+
+    <Fact>
+    Public Sub TimeLineWritesPointDecimalsUnderACommaCulture()
+        Dim ci As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim tl As ctlTimeLine = NewTimeLine(2)
+            tl.SetCurrentHole("1")
+            tl.GenerateDefaults()
+            Assert.Equal("TL,0.00,150.000,125.000,57.000,Smooth|TL,0.20,150.000,125.000,57.000,Smooth|TL,0.25,250.000,200.000,55.000,Smooth|",
+                         tl.GenCSV().Replace(Environment.NewLine, "|"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ci
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TimeLineLinksOnANewControl()
+        Dim tl As ctlTimeLine = NewTimeLine(1)
+        Dim d As Double, s As String = ""
+        Using m As New ModalAnswerer With {.OnModal = Sub(f) f.DialogResult = DialogResult.Cancel}
+            ' Cancelling the hole prompt adds no camera end points.
+            Raise(Find(Of LinkLabel)(tl, "lnkSetEnd"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        End Using
+        Assert.False(tl.GetTimeLineEntry(0, d, s))
+        ' The first focal point goes at the start.
+        tl.SetCurrentHole("1")
+        Raise(Find(Of LinkLabel)(tl, "lnkSetFocusStart"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        Assert.True(tl.GetTimeLineEntry(0, d, s))
+        Assert.Equal("0 250.000,200.000,55.000", d & " " & s)
+        ' The start tee set twice: no distance to spread the times over, so they stay.
+        Dim tl2 As ctlTimeLine = NewTimeLine(1)
+        tl2.SetCurrentHole("1")
+        Raise(Find(Of LinkLabel)(tl2, "lnkSetStart"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        Raise(Find(Of LinkLabel)(tl2, "lnkSetStart"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        tl2.GetTimeLineEntry(1, d, s)
+        Assert.Equal(0.1, d, 9)
     End Sub
 
     <Fact>
@@ -58,6 +99,8 @@ Public Class LibraryTests
         _f.Controls.Add(pv)
         _f.Show()
         pv.myInit("D:\my UniGen Projects\IDE_World\data")
+        ' Before any putt only the factor is kept.
+        pv.SetSmoothing(1)
         pv.myLoad(String.Join("|", Enumerable.Range(0, 40).Select(Function(i) i & ",0," & (10 + i / 100).ToString(Globalization.CultureInfo.InvariantCulture))))
         Assert.Equal(20, CType(Field(pv, "_listProfileZ"), List(Of Double)).Count)
         pv.SetSmoothing(2)

@@ -92,6 +92,11 @@ Public Class TestBedJobsTests
         Raise(Find(Of LinkLabel)(tl, "lnkDel"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
         Assert.Equal("Delete Inx:1", _modal.Texts.Last)
         Assert.Equal("1.00:708,741,12", Entry("MyTimeLine1", 1))
+        ' X again, with nothing selected since, deletes nothing more.
+        Dim iAsked As Integer = _modal.Texts.Count
+        Raise(Find(Of LinkLabel)(tl, "lnkDel"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+        Assert.Equal(iAsked, _modal.Texts.Count)
+        Assert.Equal("1.00:708,741,12", Entry("MyTimeLine1", 1))
         ' A double-click adds a marker where the pointer is.
         Cursor.Position = pic.PointToScreen(New Point(iAt(0.3), 20))
         Raise(pic, "OnDoubleClick", EventArgs.Empty)

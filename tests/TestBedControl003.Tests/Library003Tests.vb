@@ -33,6 +33,85 @@ Public Class Library003Tests
     End Sub
 
     <Fact>
+    Public Sub ProfileKeepsItsFactorBeforeAPuttAndDrawsWithoutGrass()
+        Using f As New Form With {.Size = New Size(800, 400)}, m As New ModalAnswerer
+            Dim pv As New ctlProfileView With {.Size = New Size(400, 200)}
+            f.Controls.Add(pv)
+            f.Show()
+            pv.myInit("D:\my UniGen Projects\IDE_World\data")
+            ' Before any putt only the factor is kept; the putt then thins to 16 or fewer.
+            pv.SetSmoothing(2)
+            IO.File.Delete(Course(_sRun) & "/Resources/Graph Grass.png")
+            pv.myLoad(String.Join("|", Enumerable.Range(0, 40).Select(Function(i) i & ",0,10")))
+            Assert.Equal(10, CType(Field(pv, "_listProfileZ"), List(Of Double)).Count)
+            Assert.StartsWith("Prob at Stage5", m.Texts.Single)
+            ' The flag loaded but the grass did not: the profile still draws.
+            Dim pic As PictureBox = Find(Of PictureBox)(pv, "picProfile")
+            pic.DrawToBitmap(New Bitmap(pic.Width, pic.Height), New Rectangle(0, 0, pic.Width, pic.Height))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PuttSpeedArrowsStepByTheShownDecimal()
+        Using f As New frmProfileSettings
+            f.myInit(_sCourseFile)
+            Dim num As NumericUpDown = Find(Of NumericUpDown)(f, "numPuttSpeed")
+            num.Value = 1
+            num.UpButton()
+            Assert.Equal("1.1", num.Text)
+            Assert.Equal(1.1D, num.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewTimeLineExportsNothingAndTakesItsFirstPoints()
+        Using f As New Form With {.Size = New Size(800, 400)}, m As New ModalAnswerer
+            Dim tl As New ctlTimeLine
+            f.Controls.Add(tl)
+            tl.myInit(1, "D:\my UniGen Projects\IDE_World")
+            Dim d As Double, s As String = ""
+            Assert.Equal("", tl.GenCSV())
+            Assert.False(tl.RepeatPrevious(7))
+            ' Cancelling the hole prompt adds no camera end points.
+            m.OnModal = Sub(dlg) dlg.DialogResult = DialogResult.Cancel
+            Raise(Find(Of LinkLabel)(tl, "lnkSetEnd"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Assert.False(tl.GetTimeLineEntry(0, d, s))
+            ' The first focal point goes at the start.
+            tl.SetCurrentHole("1")
+            Raise(Find(Of LinkLabel)(tl, "lnkSetFocusStart"), "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Assert.True(tl.GetTimeLineEntry(0, d, s))
+            Assert.Equal("0 250.000,200.000,55.000", d & " " & s)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartTeeTwiceKeepsItsTimesAndDeletesOnce()
+        Using f As New Form With {.Size = New Size(800, 400)}, m As New ModalAnswerer With {.Answer = DialogResult.Yes}
+            Dim tl As New ctlTimeLine
+            f.Controls.Add(tl)
+            f.Show()
+            tl.myInit(1, "D:\my UniGen Projects\IDE_World")
+            tl.SetCurrentHole("1")
+            Dim lnk As LinkLabel = Find(Of LinkLabel)(tl, "lnkSetStart")
+            Raise(lnk, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Raise(lnk, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Dim d As Double, s As String = ""
+            tl.GetTimeLineEntry(1, d, s)
+            Assert.Equal(0.1, d, 9)
+            ' Select the second point and delete it; X again deletes nothing more.
+            Dim pic As PictureBox = Find(Of PictureBox)(tl, "picGraph")
+            Raise(pic, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(10 + 0.1 * (pic.Width - 20)), 20, 0))
+            Raise(pic, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 20, 0))
+            Dim lnkDel As LinkLabel = Find(Of LinkLabel)(tl, "lnkDel")
+            Raise(lnkDel, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Raise(lnkDel, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(Nothing))
+            Assert.Equal({"Delete Inx:1"}, m.Texts)
+            Assert.True(tl.GetTimeLineEntry(0, d, s))
+            Assert.Equal(0.0, d)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BlendFormBlendsTheTwoDownloadedImages()
         Dim panel As BlendPanel = Nothing
         Using m As New ModalAnswerer
