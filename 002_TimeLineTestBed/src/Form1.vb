@@ -164,9 +164,12 @@ Public Class Form1
         gp.CloseFigure()
 
         Dim reg As Region = New System.Drawing.Region(gp)
+        gp.Dispose()
 
-        ' Only the area inside the path is drawn or takes clicks.
+        ' Only the area inside the path is drawn or takes clicks. The region it replaces is freed.
+        Dim oldReg As Region = Me.Region
         Me.Region = reg
+        If oldReg IsNot Nothing Then oldReg.Dispose()
 
         Me.BackColor = Color.Red
 

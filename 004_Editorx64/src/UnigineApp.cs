@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Globalization;
 using System.Windows.Forms;
 using Editor_x64;
 using Unigine;
@@ -874,14 +875,14 @@ class UnigineApp {
                     double dSideDist = 0, dStep = 0, dScale = 0, dRotate = 0;
                     // Two trees are placed per step, one on each side of the tee-to-pin line. Each
                     // sits 50–75 m out, with steps of 20–30 m and a scale of 0.5–1.0. The side
-                    // distance and step reset on each step.
+                    // distance, step, scale and rotation reset for each tree.
                     System.Random oRandom = new Random();
                     do {
-                        dSideDist = 50;
-                        dStep = 20;
-                        dScale = .5;
-                        dRotate = 0;
                         for (int i = 1; i <= 2; i++) {
+                            dSideDist = 50;
+                            dStep = 20;
+                            dScale = .5;
+                            dRotate = 0;
                             double dLabelX = 0;
                             double dLabelY = 0;
                             double dChildBrg = dBRG;
@@ -1105,7 +1106,7 @@ class UnigineApp {
     static string EnableNodeXML(int iNode, double dTime) {
         string sXML = "<parameter type=\"node.enabled\" name=\"ShotNode" + iNode.ToString() + "\">" + System.Environment.NewLine;
         sXML += "<key time=\"0\">0</key>" + System.Environment.NewLine;
-        sXML += "<key time=\"" + dTime.ToString("0.00") + "\">1</key>" + System.Environment.NewLine;
+        sXML += "<key time=\"" + dTime.ToString("0.00", CultureInfo.InvariantCulture) + "\">1</key>" + System.Environment.NewLine;
         sXML += "</parameter>";
         return sXML;
     }
@@ -1547,9 +1548,10 @@ class UnigineApp {
 
     static bool GetPNGsize(string sPNG, ref int iWid, ref int iHgt) {
         try {
-            System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(pelrito.pelritoUtils.NativePath(sPNG));
-            iWid = myimg.Width;
-            iHgt = myimg.Height;
+            using (System.Drawing.Bitmap myimg = new System.Drawing.Bitmap(pelrito.pelritoUtils.NativePath(sPNG))) {
+                iWid = myimg.Width;
+                iHgt = myimg.Height;
+            }
         } catch {
             return false;
         }
@@ -1605,7 +1607,7 @@ class UnigineApp {
         if (iTweakWhat == 1)//zscale
             SetNewNodeScale("GameBill" + iPlayerNumber.ToString(), 0, 0, 1 + (lx / 50));
         if (iTweakWhat == 2)//z offset
-            SetNewNodeData("GameBill" + iPlayerNumber.ToString(), "VO", lx.ToString("0.00"));
+            SetNewNodeData("GameBill" + iPlayerNumber.ToString(), "VO", lx.ToString("0.00", CultureInfo.InvariantCulture));
     }
 
     static void SetBallColor(string sSetTo) {
@@ -1657,7 +1659,7 @@ class UnigineApp {
         for (int i = 0; i < editor.getNumNodes(); i++) {
             Node n = editor.getNode(i);
             string s = n.getName();
-            if (s.StartsWith("GameBall") | s.StartsWith("GameBill") | s.StartsWith("PuttBill") | s.StartsWith("PuttBill")) {
+            if (s.StartsWith("GameBall") | s.StartsWith("GameBill") | s.StartsWith("PuttBill") | s.StartsWith("PuttBall")) {
                 SetNewNodeXYZ(s, 500, 500, -100, 0);
                 SetNodeEnabled(s, false);
             }
@@ -2227,7 +2229,7 @@ class UnigineApp {
             myArc.MyForeSightNodes[iNode].setWorldTransform(t);
             // The point time is stored as the node's data with three decimals.
             // AnnimateSyvatroPipe parses it back to decide when to enable the node.
-            myArc.MyForeSightNodes[iNode].setData(dTime.ToString("0.000"));
+            myArc.MyForeSightNodes[iNode].setData(dTime.ToString("0.000", CultureInfo.InvariantCulture));
             string sName = myArc.MyForeSightNodes[iNode].getName();
             // While growing, the live count follows the highest node index received. Once frozen,
             // later points are still positioned but never enabled.
@@ -3000,8 +3002,8 @@ class UnigineApp {
                     float px = 0, py = 0;
                     ToLocal(dPinX, dPinY, ref px, ref py);
                     float pz = _myTer.getHeight(px, py);
-                    line = f[0] + "," + tx.ToString("0.000") + "," + ty.ToString("0.000") + "," + tz.ToString("0.000") + "," +
-                           px.ToString("0.000") + "," + py.ToString("0.000") + "," + pz.ToString("0.000");
+                    line = f[0] + "," + tx.ToString("0.000", CultureInfo.InvariantCulture) + "," + ty.ToString("0.000", CultureInfo.InvariantCulture) + "," + tz.ToString("0.000", CultureInfo.InvariantCulture) + "," +
+                           px.ToString("0.000", CultureInfo.InvariantCulture) + "," + py.ToString("0.000", CultureInfo.InvariantCulture) + "," + pz.ToString("0.000", CultureInfo.InvariantCulture);
                     writer.WriteLine(line);
                 }
             }
@@ -3063,14 +3065,17 @@ class UnigineApp {
     }
 
     /// <summary>
-    /// Only player arcs are examined. Syvatro arcs alone do not keep animation running once player
-    /// arcs are idle.
+    /// Player and Syvatro arcs both keep the animation running while any of them still shows or
+    /// removes its pipes.
     /// </summary>
     static void CheckIfAllAnimateionsComplete() {
         bool bAllDone = true;
         foreach (ArcAnimate myArc in _myArcs) {
             if (myArc.bForeSightDisplay) bAllDone = false;
             if (myArc.bForeSightRemoval) bAllDone = false;
+        }
+        foreach (ArcAnimate myArc in _mySyvatroArcs) {
+            if (myArc.bForeSightDisplay || myArc.bForeSightRemoval) bAllDone = false;
         }
         if (bAllDone) {
             _bAnyArcAnimation = false;
@@ -3189,8 +3194,8 @@ class UnigineApp {
             bError = true;
         }
 
-        // main loop
-        while (!engine.isDone()) {
+        // main loop; none when start-up failed before the engine was made
+        while (engine != null && !engine.isDone()) {
             try {
                 // Billboards are scaled before the frame is drawn. Arc and putt animations step
                 // after it, using wall-clock time.

@@ -407,7 +407,11 @@ namespace EditorTests
                 call("GetLOCALPinLocation", args);
                 Assert.Equal(new object[] { "1", 500f, 400f, zPin }, args);
                 Assert.False((bool)call("GetLOCALPinLocation", new object[] { "5", 0f, 0f, 0f }));
-                Assert.Equal("300.000,250.000," + F((zTee + zPin) / 2f), call("GetLOCALPlayerLocation", new object[] { "1", "1", "1" }));
+                // Written with a point under a comma culture too.
+                CultureInfo ci = System.Threading.Thread.CurrentThread.CurrentCulture;
+                System.Threading.Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+                try { Assert.Equal("300.000,250.000," + F((zTee + zPin) / 2f), call("GetLOCALPlayerLocation", new object[] { "1", "1", "1" })); }
+                finally { System.Threading.Thread.CurrentThread.CurrentCulture = ci; }
             }
         }
     }

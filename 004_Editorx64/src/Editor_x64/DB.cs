@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using System.IO;
+using System.Globalization;
 
 using pelrito;
 using Unigine;
@@ -85,9 +86,9 @@ namespace Editor_x64
                     float myY = (lyTee + lyPin) / 2.0f;
                     float myZ = (lzTee + lzPin) / 2.0f;
 
-                    // Formatted with the current culture, so the decimal separator may itself be a
-                    // comma and clash with the field commas.
-                    sLoc = myX.ToString("0.000") + "," + myY.ToString("0.000") + "," + myZ.ToString("0.000");
+                    // Formatted with a point, whatever the culture, so no decimal separator clashes
+                    // with the field commas.
+                    sLoc = myX.ToString("0.000", CultureInfo.InvariantCulture) + "," + myY.ToString("0.000", CultureInfo.InvariantCulture) + "," + myZ.ToString("0.000", CultureInfo.InvariantCulture);
                     return sLoc;
                 }
             }

@@ -224,8 +224,9 @@ namespace Editor_x64
         public double getPlayBackSpeed(float fTime)
         {
             int dir = 0;
-            // With no playback window open, playback runs at normal speed, a factor of 1.
-            if (_frmPlayBack == null) return 1.0f;
+            // With no playback window open, or once it is closed, playback runs at normal speed, a
+            // factor of 1.
+            if (_frmPlayBack == null || _frmPlayBack.IsDisposed) return 1.0f;
             // Joystick movement is applied before the speed is read, so a nudge takes effect on
             // the same frame.
             if (myJoystick.hasMoved(ref dir))

@@ -73,7 +73,10 @@ namespace Editor_x64
             gp.AddLine(iWidth - radius, iHeight, radius, iHeight);
             gp.AddArc(new Rectangle(0, iHeight - radius, radius, radius), 90, 90);
             gp.CloseFigure();
+            Region oldRegion = Region;
             Region = new Region(gp);
+            gp.Dispose();
+            if (oldRegion != null) oldRegion.Dispose();
         }
 
         private void RaiseProfileEvent(int iFunc)
