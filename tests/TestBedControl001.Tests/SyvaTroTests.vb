@@ -205,6 +205,8 @@ Public Class SyvaTroTests
         Assert.Equal("134", Ctl("lblLaunchSpeed").Text)
         SendShot(Launch("A2"))
         WaitFor(Function() TrajectoryFiles().Length = 0, "files cleared")
+        ' The settings file, SyvaTro.TXT, is kept.
+        Assert.Equal("10", pelritoUtils.GetSetting("ACTIVEHOLE", _sSettings))
         WaitFor(Function() Ctl("lblDist").Text = "" AndAlso Ctl("lblCarry").Text = "" AndAlso Ctl("txtProgress").Text = "", "readouts cleared")
     End Sub
 
