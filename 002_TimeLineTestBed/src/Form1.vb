@@ -40,11 +40,11 @@ Public Class Form1
 
     End Sub
 
-    Private Sub MylTimeLine1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyTimeLine1.Load
+    Private Sub MyTimeLine1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyTimeLine1.Load
 
     End Sub
 
-    Private Sub CtlTimeLine1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyTimeLine2.Load
+    Private Sub MyTimeLine2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyTimeLine2.Load
 
     End Sub
 
