@@ -52,12 +52,9 @@ Public Class Form1
 
         Dim defTemplate As String = pelritoUtils.ReadCompleteFile("D:\my UniGen Projects\Beta1\Resources\FlyThrough.track")
 
-        Dim data1 As String = MyTimeLine1.GenXML
-        Dim data2 As String = MyTimeLine2.GenXML
-
         ' If a placeholder is missing from the template, that Replace leaves the text unchanged.
-        defTemplate = defTemplate.Replace("{FLYCAMARRAY}", data1)
-        defTemplate = defTemplate.Replace("{FLYCAMFOCUSARRAY}", data2)
+        defTemplate = defTemplate.Replace("{FLYCAMARRAY}", MyTimeLine1.GenXML)
+        defTemplate = defTemplate.Replace("{FLYCAMFOCUSARRAY}", MyTimeLine2.GenXML)
 
         pelritoUtils.WriteCompleteFile("e:\rubbish\\DynamicFlyThrough.track", defTemplate)
 
@@ -109,13 +106,11 @@ Public Class Form1
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
         ' speed test
-        Dim s As DateTime = Now
+        Dim dtStart As DateTime = Now
         For t As Integer = 1 To 500
             MyProfileView.myRefresh(t)
         Next
-        Dim fin As DateTime = Now
-        Dim t3 As TimeSpan = fin.Subtract(s)
-        Dim secs As Double = t3.TotalSeconds
+        Dim secs As Double = Now.Subtract(dtStart).TotalSeconds
 
         ' The time shown covers all 500 redraws, not one. Now has a coarse resolution, so short
         ' totals are rough.
