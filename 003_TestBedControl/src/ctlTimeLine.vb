@@ -59,22 +59,20 @@ Public Class ctlTimeLine
         Dim dFrac As Double = (X - _iGraphOriginX) / iWidth
         Dim dLowestDifference As Double = 0.01
         Dim iLowestInx As Integer = -1
-        Dim iTempI As Integer = 0
+        Dim iInx As Integer = 0
 
-        For Each temp In _MyTimeLineEntries
-            If Math.Abs(temp.dTimeFraction - dFrac) < dLowestDifference Then
-                dLowestDifference = Math.Abs(temp.dTimeFraction - dFrac)
-                iLowestInx = iTempI
+        For Each oEntry In _MyTimeLineEntries
+            If Math.Abs(oEntry.dTimeFraction - dFrac) < dLowestDifference Then
+                dLowestDifference = Math.Abs(oEntry.dTimeFraction - dFrac)
+                iLowestInx = iInx
             End If
-            iTempI += 1
+            iInx += 1
         Next
         Return iLowestInx
     End Function
 
     Private Function getMouseLoc() As Point
-        Dim loc As Point = picGraph.PointToClient(System.Windows.Forms.Cursor.Position)
-        loc = loc
-        Return loc
+        Return picGraph.PointToClient(System.Windows.Forms.Cursor.Position)
     End Function
 
     Private Sub picGraph_DoubleClick(sender As System.Object, e As System.EventArgs) Handles picGraph.DoubleClick
@@ -149,8 +147,8 @@ Public Class ctlTimeLine
 
         Dim iEntrywidth As Integer = 6
         Dim iEntryHeight As Integer = 10
-        For Each temp In _MyTimeLineEntries
-            Dim loc As Point = New Point(_iGraphOriginX + temp.dTimeFraction * iWidth, _iGraphOriginY)
+        For Each oEntry In _MyTimeLineEntries
+            Dim loc As Point = New Point(_iGraphOriginX + oEntry.dTimeFraction * iWidth, _iGraphOriginY)
             Dim rec As Rectangle = New Rectangle(loc.X - iEntrywidth / 2, loc.Y - iEntryHeight / 2, iEntrywidth, iEntryHeight)
             g.FillRectangle(Brushes.Azure, rec)
             g.DrawRectangle(Pens.Black, rec)
@@ -174,10 +172,10 @@ Public Class ctlTimeLine
         Dim sPrefix As String
         If _iTimeLineMode = 1 Then sPrefix = "KF" Else sPrefix = "TL"
 
-        For Each temp As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
+        For Each oEntry As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
             ' Line format is prefix, time to two decimals, then the settings text, so 0.4567 is
             ' saved as 0.46.
-            Dim sLine As String = sPrefix & "," & temp.dTimeFraction.ToString("0.00", CultureInfo.InvariantCulture) & "," & temp.sSetting
+            Dim sLine As String = sPrefix & "," & oEntry.dTimeFraction.ToString("0.00", CultureInfo.InvariantCulture) & "," & oEntry.sSetting
             sRawResultCSV = sRawResultCSV & sLine & Environment.NewLine
         Next
         Return sRawResultCSV
@@ -188,14 +186,14 @@ Public Class ctlTimeLine
     ''' lines. Existing entries are cleared first.
     ''' </summary>
     Public Sub RestoreFromCSV(sCSV As String)
-        Dim rawOriginPatchCSVs As List(Of String) = pelritoUtils.ReadAllLines(sCSV)
+        Dim lsLines As List(Of String) = pelritoUtils.ReadAllLines(sCSV)
         If _MyTimeLineEntries IsNot Nothing Then _MyTimeLineEntries.Clear()
         lblID.Text = ""
-        For Each sLine As String In rawOriginPatchCSVs
+        For Each sLine As String In lsLines
             If (_iTimeLineMode = 1 And sLine.StartsWith("KF")) Or (_iTimeLineMode = 2 And sLine.StartsWith("TL")) Then
-                Dim time As Double = getCSVFieldN(1, sLine, ",")
+                Dim dTime As Double = getCSVFieldN(1, sLine, ",")
                 Dim sSettings As String = getCSVRemainingFields(2, sLine, ",")
-                AddTimeLineEntry(time, sSettings)
+                AddTimeLineEntry(dTime, sSettings)
             End If
         Next
     End Sub
@@ -234,46 +232,46 @@ Public Class ctlTimeLine
 
         sXML = sXML & "<keys_x>" & Environment.NewLine
         iInx = 0
-        For Each temp As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
+        For Each oEntry As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
             iType = 1
             sHandles = ""
             ' Flags are matched as substrings anywhere in the settings text.
-            If temp.sSetting.Contains("Smooth") Then
+            If oEntry.sSetting.Contains("Smooth") Then
                 iType = 4
                 sHandles = GenHandles(iInx, 0)
             End If
 
             ' Time is written with full default precision here, while GenCSV keeps only two
             ' decimals.
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(0, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(0, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
 
             iInx += 1
         Next
         sXML = sXML & "</keys_x>" & Environment.NewLine
         sXML = sXML & "<keys_y>" & Environment.NewLine
         iInx = 0
-        For Each temp As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
+        For Each oEntry As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
             iType = 1
             sHandles = ""
-            If temp.sSetting.Contains("Smooth") Then
+            If oEntry.sSetting.Contains("Smooth") Then
                 iType = 4
                 sHandles = GenHandles(iInx, 1)
             End If
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(1, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(1, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
             iInx += 1
         Next
         sXML = sXML & "</keys_y>" & Environment.NewLine
         sXML = sXML & "<keys_z>" & Environment.NewLine
         iInx = 0
         ' Z keys are type 4 even without Smooth, unlike X and Y, which fall back to type 1.
-        For Each temp As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
+        For Each oEntry As ctlTimeLine.clsTimeLineEntry In _MyTimeLineEntries
             iType = 4
             sHandles = ""
-            If temp.sSetting.Contains("Smooth") Then
+            If oEntry.sSetting.Contains("Smooth") Then
                 iType = 4
                 sHandles = GenHandles(iInx, 2)
             End If
-            sXML = sXML & "<key time=""" & temp.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(2, temp.sSetting, ",") & "</key>" & Environment.NewLine
+            sXML = sXML & "<key time=""" & oEntry.dTimeFraction.ToString(CultureInfo.InvariantCulture) & """ type=""" & iType & """" & sHandles & ">" & getCSVField(2, oEntry.sSetting, ",") & "</key>" & Environment.NewLine
             iInx += 1
         Next
         sXML = sXML & "</keys_z>" & Environment.NewLine
@@ -437,11 +435,11 @@ Public Class ctlTimeLine
             pelritoMaths.BrgDistCalc2D(dPinLat, dPinLong, dBearing, -1 * dOffset, dLat, dLong)
             dZ = dPinZ
         End If
-        Dim xx As Double = 0
-        Dim yy As Double = 0
+        Dim dLocalX As Double = 0
+        Dim dLocalY As Double = 0
 
-        ToLocal(dLat, dLong, xx, yy)
-        sResult = xx.ToString("0.000", CultureInfo.InvariantCulture) & "," & yy.ToString("0.000", CultureInfo.InvariantCulture) & "," & dZ.ToString("0.000", CultureInfo.InvariantCulture)
+        ToLocal(dLat, dLong, dLocalX, dLocalY)
+        sResult = dLocalX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dLocalY.ToString("0.000", CultureInfo.InvariantCulture) & "," & dZ.ToString("0.000", CultureInfo.InvariantCulture)
         Return sResult
     End Function
 
@@ -555,9 +553,9 @@ Public Class ctlTimeLine
                 Dim dTargX As Double = 0
                 Dim dTargY As Double = 0
                 pelritoMaths.BrgDistCalc2D(PINCoord.X, PINCoord.Y, dBrg, camAltitude, dTargX, dTargY)
-                dBrg += 2 * Math.PI / pelritoUtils.ToDouble(iSteps)
+                dBrg += 2 * Math.PI / iSteps
 
-                Dim dTimeFraction As Double = pelritoUtils.ToDouble(iInx) / pelritoUtils.ToDouble(iSteps)
+                Dim dTimeFraction As Double = iInx / iSteps
                 Dim sCSV As String = dTargX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dTargY.ToString("0.000", CultureInfo.InvariantCulture) & "," & (PINCoord.Z + zOffset).ToString("0.000", CultureInfo.InvariantCulture) & ",Smooth"
                 AddTimeLineEntry(999, sCSV)
             Next
