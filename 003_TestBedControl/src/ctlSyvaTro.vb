@@ -190,13 +190,13 @@ Public Class ctlSyvaTro
             Dim dSecHgt As Double = dHgt / 5
             Dim dSecTime As Double = dtime / 5
 
-            For z As Integer = 0 To 4
+            For iStep As Integer = 0 To 4
 
                 Dim dPT As pelritoMaths.dPT3d = New pelritoMaths.dPT3d
 
-                pelritoMaths.BrgDistCalc2D(lstLocs(i - 1).dPT.X, lstLocs(i - 1).dPT.Y, dBrg, dSecDist * z, dPT.X, dPT.Y)
-                dPT.Z = lstLocs(i - 1).dPT.Z + (dSecHgt * z)
-                Dim dNewTime As Double = lstLocs(i - 1).dTime + (dSecTime * z)
+                pelritoMaths.BrgDistCalc2D(lstLocs(i - 1).dPT.X, lstLocs(i - 1).dPT.Y, dBrg, dSecDist * iStep, dPT.X, dPT.Y)
+                dPT.Z = lstLocs(i - 1).dPT.Z + (dSecHgt * iStep)
+                Dim dNewTime As Double = lstLocs(i - 1).dTime + (dSecTime * iStep)
 
                 sb.Append(iNum.ToString & "," & dNewTime.ToString("0.000") & "," & dPT.asXYZ & "|")
                 iNum += 1
@@ -232,10 +232,10 @@ Public Class ctlSyvaTro
 
         ' Splitting on "}" leaves each trajectory sample in its own chunk with its own Time and
         ' Position.
-        Dim lst() As String = sMsg.Split("}"c)
+        Dim aryLines() As String = sMsg.Split("}"c)
         If bLive Then SaveCompleteHistory(sMsg)
 
-        Dim dtX As Double = pelritoUtils.getCSVFieldN(0, txtXYZ.Text, ",")
+        Dim dTX As Double = pelritoUtils.getCSVFieldN(0, txtXYZ.Text, ",")
         Dim dTY As Double = pelritoUtils.getCSVFieldN(1, txtXYZ.Text, ",")
         Dim dTZ As Double = pelritoUtils.getCSVFieldN(2, txtXYZ.Text, ",")
         Dim dBrg As Double = pelritoUtils.ToDouble(txtBrg.Text)
@@ -243,9 +243,9 @@ Public Class ctlSyvaTro
         Dim i As Integer = 0
         Dim sLast As String = ""
         Dim sOut As String = ""
-        Dim lst2 As New List(Of clsLoc)
+        Dim lstLocs As New List(Of clsLoc)
 
-        For Each sLine As String In lst
+        For Each sLine As String In aryLines
             Dim iPos As Integer = sLine.IndexOf("""Time""")
             If iPos = -1 Then Continue For
             Dim iPosEnd As Integer = sLine.IndexOf(",", iPos)
@@ -280,17 +280,17 @@ Public Class ctlSyvaTro
             Dim dTrgX As Double = 0
             Dim dTrgY As Double = 0
             Dim dTrgZ As Double = 0
-            pelritoMaths.BrgDistCalc2D(dtX, dTY, pelritoMaths.asRads(dBrg), dX, dTrgX, dTrgY)
+            pelritoMaths.BrgDistCalc2D(dTX, dTY, pelritoMaths.asRads(dBrg), dX, dTrgX, dTrgY)
             ' The monitor's X is carried along the tee bearing and its Z at bearing plus 90
             ' degrees from that point, while its Y (height) is added to the tee Z. With tee
             ' 750,750,10 and Y = 20, the target Z is 30.
             pelritoMaths.BrgDistCalc2D(dTrgX, dTrgY, pelritoMaths.asRads(dBrg) + (Math.PI / 2), dZ, dTrgX, dTrgY)
             dTrgZ = dTZ + dY
 
-            Dim dpt As clsLoc = New clsLoc
-            dpt.dPT = New pelritoMaths.dPT3d(dTrgX, dTrgY, dTrgZ)
-            dpt.dTime = dTim
-            lst2.Add(dpt)
+            Dim cLoc As clsLoc = New clsLoc
+            cLoc.dPT = New pelritoMaths.dPT3d(dTrgX, dTrgY, dTrgZ)
+            cLoc.dTime = dTim
+            lstLocs.Add(cLoc)
 
             sLast = i.ToString & "," & dTrgX.ToString("0.000") & "," & dTrgY.ToString("0.000") & "," & dTrgZ.ToString("0.000")
 
@@ -302,11 +302,11 @@ Public Class ctlSyvaTro
             txt.AppendText(sLast & Environment.NewLine)
             ' Each live trajectory message writes a new numbered file, named from the update
             ' number and the ball letter.
-            OutputFullArray(_sConfigFolder & "\" & _iUpdateNum.ToString & sBallID & ".TXT", lst2)
+            OutputFullArray(_sConfigFolder & "\" & _iUpdateNum.ToString & sBallID & ".TXT", lstLocs)
             _iUpdateNum += 1
         End If
 
-        _iLastLine = lst.Count - 4
+        _iLastLine = aryLines.Count - 4
         _iLastLength = sMsg.Length
 
     End Sub
@@ -482,7 +482,7 @@ Public Class ctlSyvaTro
     End Function
 
 
-    Private Sub CheckedListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkHistoric.SelectedIndexChanged
+    Private Sub chkHistoric_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkHistoric.SelectedIndexChanged
 
 
     End Sub
@@ -563,8 +563,8 @@ Public Class ctlSyvaTro
             UpdateTextBox(txtProgress, e.Message, True, "")
             ' Carry is read only from messages that contain a Measurement.
             If e.Message.Contains("Measurement") Then
-                Dim sT As String = SimpleExtract("""Carry""", e.Message)
-                If sT <> "" Then _sCarry = mtoyard(pelritoUtils.ToDouble(SimpleExtract("""Carry""", e.Message))).ToString("0")
+                Dim sCarry As String = SimpleExtract("""Carry""", e.Message)
+                If sCarry <> "" Then _sCarry = mtoyard(pelritoUtils.ToDouble(sCarry)).ToString("0")
             End If
 
         ElseIf e.Message.Contains("LiveApex") Then
