@@ -25,9 +25,7 @@ Public Class frmPuttFlyThroughOptions
   End Sub
 
   Private Sub LoadFlightStyle2Settings()
-    Dim iVal As Integer
-    iVal = pelritoUtils.ToInt(pelritoUtils.GetSetting("PUTSTARTBEHIND", _sConfigFile, -1))
-    numStartBehind.Value = iVal
+    numStartBehind.Value = pelritoUtils.ToInt(pelritoUtils.GetSetting("PUTSTARTBEHIND", _sConfigFile, -1))
     numPullBack.Value = pelritoUtils.ToInt(pelritoUtils.GetSetting("PUTPULLBACK", _sConfigFile, -1))
     numPullSide.Value = pelritoUtils.ToInt(pelritoUtils.GetSetting("PUTPULLSIDE", _sConfigFile, -1))
     numInitialHgt2.Value = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTINITIALCAMERAHGT2", _sConfigFile, -1))
@@ -35,13 +33,8 @@ Public Class frmPuttFlyThroughOptions
   End Sub
 
   Private Sub LoadFlightStyle3Settings()
-    Dim iVal As Double
-    iVal = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTSTARTBEHINDPIN", _sConfigFile, -1))
-    numStartBehindPin.Value = iVal
-
-    iVal = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTLATOFFSETFROMPIN", _sConfigFile, -1))
-    numLatOffsetFromPin.Value = iVal
-
+    numStartBehindPin.Value = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTSTARTBEHINDPIN", _sConfigFile, -1))
+    numLatOffsetFromPin.Value = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTLATOFFSETFROMPIN", _sConfigFile, -1))
     numInitialHgt3.Value = pelritoUtils.ToDouble(pelritoUtils.GetSetting("PUTINITIALCAMERAHGT3", _sConfigFile, -1))
   End Sub
 
