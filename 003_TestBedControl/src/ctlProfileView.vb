@@ -72,7 +72,7 @@ Public Class ctlProfileView
 
         Dim dRange As Double = _dMax - _dMin
         Dim dScalefactorV As Double = iHeight / dRange
-        Dim dScalefactorH As Double = CDbl(iWidth2) / (_listProfileZ.Count - 1)
+        Dim dScalefactorH As Double = iWidth2 / (_listProfileZ.Count - 1)
         Dim sb As New System.Drawing.SolidBrush(c)
 
         If _bmpGrass Is Nothing Then Exit Sub
@@ -122,7 +122,7 @@ Public Class ctlProfileView
         Dim dRange As Double = _dMax - _dMin
 
         Dim dScalefactorV As Double = iHeight / dRange
-        Dim dScalefactorH As Double = CDbl(iWidth) / (_listProfileZ.Count - 1)
+        Dim dScalefactorH As Double = iWidth / (_listProfileZ.Count - 1)
         Dim sb As New System.Drawing.SolidBrush(c)
         Dim tb As System.Drawing.TextureBrush
 
@@ -289,9 +289,9 @@ Public Class ctlProfileView
                 ' Straight-line interpolation between neighbouring points: x1=0, x2=30, y1=100,
                 ' y2=70 and iX=10 give 90. Left of the first point gives its y, right of the last
                 ' point gives the last y, and fewer than three points give 0.
-                Dim dScale As Double = (CDbl(iX - x1) / CDbl(x2 - x1))   'how far are we between x1 and x2?
+                Dim dScale As Double = ((iX - x1) / (x2 - x1))   'how far are we between x1 and x2?
                 Dim dYRange As Double = CDbl(y2) - CDbl(y1)              'how far apart are the Y values
-                Dim dResult As Double = CDbl(_ProfilePix(i - 1).Y) + (dYRange * dScale)
+                Dim dResult As Double = _ProfilePix(i - 1).Y + (dYRange * dScale)
                 Return dResult
 
             End If
@@ -503,25 +503,25 @@ Public Class ctlProfileView
         End While
 
         If _iDisplayMode = 2 Then
-            Dim i = 0
+            Dim iStage = 0
             Try
 
                 _bmpBall = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\graph ball.png"))
-                i = 1
+                iStage = 1
                 _bmpFlag = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\graph flag.png"))
-                i = 2
+                iStage = 2
                 _imgBk = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Background.png"))
-                i = 3
+                iStage = 3
                 _imgGloss = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Foreground.png"))
-                i = 4
+                iStage = 4
                 _bmpSoil = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Soil.png"))
-                i = 5
+                iStage = 5
                 _bmpGrass = New Bitmap(IO.File.OpenRead(_sResourcesFolder & "\Graph Grass.png"))
-                i = 6
+                iStage = 6
             Catch ex As Exception
                 ' The stage number is how many images loaded before the failure. Images from that
                 ' stage on stay unloaded, and each drawing step skips what it lacks.
-                MessageBox.Show("Prob at Stage" & i & "=" & ex.Message)
+                MessageBox.Show("Prob at Stage" & iStage & "=" & ex.Message)
             End Try
         End If
 
