@@ -357,14 +357,14 @@ Public Class pelritoMaths
     ''' </summary>
     Public Shared Function GetNodeListRectangle(myNodes As List(Of dPT3d)) As dRECT3d
         If myNodes.Count < 1 Then Return New dRECT3d(New dPT3d(0, 0, 0), New dPT3d(0, 0, 0))
-        Dim xsect As New dRECT3d(myNodes.First, myNodes.Last)
+        Dim rect As New dRECT3d(myNodes.First, myNodes.Last)
         For Each pt As dPT3d In myNodes
-            If pt.X < xsect.pLL.X Then xsect.pLL.X = pt.X
-            If pt.Y < xsect.pLL.Y Then xsect.pLL.Y = pt.Y
-            If pt.X > xsect.pUR.X Then xsect.pUR.X = pt.X
-            If pt.Y > xsect.pUR.Y Then xsect.pUR.Y = pt.Y
+            If pt.X < rect.pLL.X Then rect.pLL.X = pt.X
+            If pt.Y < rect.pLL.Y Then rect.pLL.Y = pt.Y
+            If pt.X > rect.pUR.X Then rect.pUR.X = pt.X
+            If pt.Y > rect.pUR.Y Then rect.pUR.Y = pt.Y
         Next
-        Return xsect
+        Return rect
     End Function
 
     Public Shared Function GetRectUnion(r1 As dRECT3d, r2 As dRECT3d) As dRECT3d
@@ -492,10 +492,10 @@ Public Class pelritoMaths
         If Not IO.File.Exists(sJFL) Then Return ""
         Dim objReader As New IO.StreamReader(sJFL)
         Do
-            Dim collinc As String = objReader.ReadLine()
-            If collinc Is Nothing Then Exit Do
-            Dim sEXTENTS As String = ExtractJSONfield("_EXTENTS", collinc)
-            Dim sGeom As String = ExtractJSONfield("_GEOM", collinc)
+            Dim sLine As String = objReader.ReadLine()
+            If sLine Is Nothing Then Exit Do
+            Dim sEXTENTS As String = ExtractJSONfield("_EXTENTS", sLine)
+            Dim sGeom As String = ExtractJSONfield("_GEOM", sLine)
             Dim bTEST As Boolean = False
             If sEXTENTS <> "" Then
                 sEXTENTS = sEXTENTS.Replace("RECTANGLE", "LINESTRING")
@@ -512,7 +512,7 @@ Public Class pelritoMaths
             If bTEST = True Then
                 Dim cpts As New List(Of dPT3d)
                 WKTtoPTS(sGeom, cpts)
-                If PointInActualPolygon(dPT, cpts) = True Then sRes &= collinc & Environment.NewLine
+                If PointInActualPolygon(dPT, cpts) = True Then sRes &= sLine & Environment.NewLine
             End If
 
         Loop
@@ -644,14 +644,14 @@ Public Class pelritoMaths
     ''' Returns the list's own object, not a copy. An empty list returns a new point at 0,0,0.
     ''' </summary>
     Public Shared Function FindClosestNode(pts As List(Of dPT3d), pt As dPT3d) As dPT3d
-        Dim dist As Double = 99999999
+        Dim minDist As Double = 99999999
         Dim n As Integer
-        Dim minDist As Double
+        Dim dist As Double
         Dim minpt As New dPT3d(0, 0, 0)
         For n = 0 To pts.Count - 1
-            minDist = GetDist(pt.X, pt.Y, pts(n).X, pts(n).Y)
-            If minDist < dist Then
-                dist = minDist
+            dist = GetDist(pt.X, pt.Y, pts(n).X, pts(n).Y)
+            If dist < minDist Then
+                minDist = dist
                 minpt = pts(n)
             End If
         Next
