@@ -92,10 +92,10 @@ Public Class pelritoMaths
     ''' Example: 90 / 57.2957795... = 1.5708, a quarter turn.
     ''' </summary>
     Public Shared Function asRads(dDegs As Double) As Double
-        Return dDegs / 57.29577951308232
+        Return dDegs / (180 / Math.PI)
     End Function
     Public Shared Function asDegs(dRads As Double) As Double
-        Return dRads * 57.29577951308232
+        Return dRads * (180 / Math.PI)
     End Function
 
     ''' <summary>
@@ -192,7 +192,7 @@ Public Class pelritoMaths
             End If
             If dy = 0 Then
                 If dx > 0 Then Return (Math.PI / 2)
-                If dx < 0 Then Return (4.71238898038469)
+                If dx < 0 Then Return (Math.PI * 3 / 2)
             End If
 
             ' Atan gives the angle off the north-south axis; the sign tests below move it into the
@@ -278,7 +278,7 @@ Public Class pelritoMaths
             ' joined into one linestring.
             For deg As Integer = 0 To 360 Step 5
                 Dim dnpt As New dPT3d(0, 0, 0)
-                BrgDistCalc2D(pta.X, pta.Y, asRads(Convert.ToDouble(deg)), d, dnpt.X, dnpt.Y)
+                BrgDistCalc2D(pta.X, pta.Y, asRads(deg), d, dnpt.X, dnpt.Y)
                 pts.Add(New dPT3d(dnpt))
             Next
         Next
@@ -346,8 +346,7 @@ Public Class pelritoMaths
             dOutlines.Add(New dPT3d(ax, ay, 0))
         Next
 
-        Dim sPGON As String = PolyLinetoWKT(dOutlines, False)
-        Return sPGON
+        Return PolyLinetoWKT(dOutlines, False)
     End Function
 
     ''' <summary>
@@ -379,7 +378,6 @@ Public Class pelritoMaths
 
     Public Shared Function PolyLineMidPoint(pts As List(Of dPT3d)) As dPT3d
         Dim dLen As Double = CalcTotalLength(pts, False)
-        Dim dPt2d As New dPT3d(0, 0, 0)
         Return CalcXYDownLine(pts, dLen / 2, 0)
     End Function
 
@@ -706,13 +704,10 @@ Public Class pelritoMaths
         Dim n As Integer = 1
         If nodes.Count < 2 Then Return False
         Dim p1, p2 As New dPT3d
-        Dim offsets As New List(Of dPT3d)
         For n = 1 To nodes.Count - 1
-            offsets.Clear()
             p1 = nodes(n - 1)
             p2 = nodes(n)
             Dim dBrg As Double = GetBearing(p1.X, p1.Y, p2.X, p2.Y)
-            Dim len As Double = GetDist(p1.X, p1.Y, p2.X, p2.Y)
             Dim pty1 As New dPT3d
             Dim pty2 As New dPT3d
             BrgDistCalc2D(p1.X, p1.Y, dBrg + Math.PI / 2, dOffset, pty1.X, pty1.Y)
