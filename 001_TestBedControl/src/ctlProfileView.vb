@@ -2,8 +2,6 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 Imports TestBedControl.frmPuttFlythroughOptions
 Imports TestBedControl.frmProfileSettings
-Imports TestBedControl.kmtUtils
-Imports TestBedControl.kmtUtils.kmtWin
 Imports System.IO
 Imports System.Runtime.InteropServices
 
