@@ -53,21 +53,18 @@ Public Class ctlProfileView
                           ByVal c As Color, iWidth As Integer, iOffset As Integer)
 
         Dim points As New List(Of Point)
-        Dim ixFirst As Integer
+        Dim ixImage As Integer
         Dim iyImage As Integer
-        Dim iyFirst As Integer
         Dim iyFirstImage As Integer
         Dim ixPointImage As Integer
         Dim iyPointImage As Integer
 
         iyImage = picProfile.Height - 1
-        ixFirst = 0
-        ixFirst = picProfile.Width - 0
+        ixImage = picProfile.Width
         Dim dRange As Double = _dMax - _dMin
         Dim dyScale As Double = iyImage / dRange
-        Dim ds As Double = ixFirst / (_listProfileZ.Count - 1)
+        Dim ds As Double = ixImage / (_listProfileZ.Count - 1)
 
-        Dim sb As New SolidBrush(c)
         If _bmpGrass Is Nothing Then
             Return
         End If
@@ -98,7 +95,7 @@ Public Class ctlProfileView
             _ProfilePix.Add(New Point(ixPointImage, iyPointImage))
         Next
 
-        points.Add(New Point(ixFirst + 10, iyPointImage + iOffset))
+        points.Add(New Point(ixImage + 10, iyPointImage + iOffset))
 
         ' Texture first, then the colour pen over it; the colour's alpha decides how much texture
         ' shows.
@@ -116,19 +113,17 @@ Public Class ctlProfileView
 
 
         Dim points As New List(Of Point)
-        Dim ixFirst As Integer
+        Dim ixImage As Integer
         Dim iyImage As Integer
-        Dim iyFirst As Integer
         Dim iyFirstImage As Integer
         Dim ixPointImage As Integer
         Dim iyPointImage As Integer
 
         iyImage = picProfile.Height - 1
-        ixFirst = 0
-        ixFirst = picProfile.Width - 0
+        ixImage = picProfile.Width
         Dim dRange As Double = _dMax - _dMin
         Dim dyScale As Double = iyImage / dRange
-        Dim ds As Double = ixFirst / (_listProfileZ.Count - 1)
+        Dim ds As Double = ixImage / (_listProfileZ.Count - 1)
 
         Dim sb As New SolidBrush(c)
         If _bmpSoil Is Nothing Then
@@ -155,8 +150,8 @@ Public Class ctlProfileView
             points.Add(New Point(ixPointImage, iyPointImage))
         Next
 
-        points.Add(New Point(ixFirst + 10, iyPointImage))
-        points.Add(New Point(ixFirst, iyImage))
+        points.Add(New Point(ixImage + 10, iyPointImage))
+        points.Add(New Point(ixImage, iyImage))
 
         If bSolid Then
             g.FillClosedCurve(sb, points.ToArray)
@@ -359,17 +354,17 @@ Public Class ctlProfileView
     ''' 11 give a range of 1 and become 9.8 to 11.2 after 20% padding on each side.
     ''' </summary>
     Private Sub Analysis()
-        Dim sng As Double
+        Dim dZ As Double
         Dim dFreeSpace As Double
         Dim dDistFromTop As Double
         Dim dFinalY As Double
 
-        For Each sng In _listProfileZ
-            If sng < _dMin Then
-                _dMin = sng
+        For Each dZ In _listProfileZ
+            If dZ < _dMin Then
+                _dMin = dZ
             End If
-            If sng > _dMax Then
-                _dMax = sng
+            If dZ > _dMax Then
+                _dMax = dZ
             End If
         Next
 
@@ -424,9 +419,9 @@ Public Class ctlProfileView
     ''' </summary>
     Private Function GetSettingWithDefault(ByVal strSetting As String, ByVal strSettingFile As String, ByVal sDefault As String)
         Dim s As String
-        Dim iI As Integer = -1
+        Dim iLine As Integer = -1
 
-        s = GetSetting(strSetting, strSettingFile, iI)
+        s = GetSetting(strSetting, strSettingFile, iLine)
         If s = "" Then
             s = sDefault
             SetSetting(strSetting, s, strSettingFile)
