@@ -224,28 +224,28 @@ Public Class ctlTimeLine
     ''' as 0, so end keys get half of the one-sided third.
     ''' </summary>
     Private Function GenHandles(ByVal iInx As Integer, ByVal iPart As Integer) As String
-        Dim iddX As Double = 0
-        Dim iddY As Double = 0
-        Dim itdx As Double = 0
-        Dim itdy As Double = 0
+        Dim dInValue As Double = 0
+        Dim dOutValue As Double = 0
+        Dim dInTime As Double = 0
+        Dim dOutTime As Double = 0
 
         If iInx > 0 Then
-            itdx = (_MyTimeLineEntries(iInx - 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
-            iddX = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx - 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
+            dInTime = (_MyTimeLineEntries(iInx - 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
+            dInValue = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx - 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
         End If
 
         If iInx + 1 < _MyTimeLineEntries.Count Then
-            itdy = (_MyTimeLineEntries(iInx + 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
-            iddY = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx + 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
+            dOutTime = (_MyTimeLineEntries(iInx + 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
+            dOutValue = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx + 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
         End If
 
-        itdx = (itdx - itdy) / 2
-        iddX = (iddX - iddY) / 2
+        dInTime = (dInTime - dOutTime) / 2
+        dInValue = (dInValue - dOutValue) / 2
 
-        itdy = -1 * itdx
-        iddY = -1 * iddX
+        dOutTime = -1 * dInTime
+        dOutValue = -1 * dInValue
 
-        Return " handles=""" & itdx.ToString("0.000000", CultureInfo.InvariantCulture) & " " & iddX.ToString("0.000000", CultureInfo.InvariantCulture) & " " & itdy.ToString("0.000000", CultureInfo.InvariantCulture) & " " & iddY.ToString("0.000000", CultureInfo.InvariantCulture) & """"
+        Return " handles=""" & dInTime.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dInValue.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dOutTime.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dOutValue.ToString("0.000000", CultureInfo.InvariantCulture) & """"
     End Function
 
     Public Function GenXML() As String
@@ -524,12 +524,12 @@ Public Class ctlTimeLine
         Dim sResult As String = SelectHoleXYZ("Select initial Focal point", "PIN")
         If sResult <> "" Then
 
-            Dim dEvaFrac As Double = 1
+            Dim dFocusFrac As Double = 1
             ' The focal point goes at the end of the timeline, or at the start if the list is
             ' empty.
-            If _MyTimeLineEntries.Count = 0 Then dEvaFrac = 0
+            If _MyTimeLineEntries.Count = 0 Then dFocusFrac = 0
 
-            AddTimeLineEntry(dEvaFrac, sResult)
+            AddTimeLineEntry(dFocusFrac, sResult)
         End If
     End Sub
 
