@@ -144,7 +144,7 @@ Public Class ctlTimeLine
         Dim iTimeTickCount As Integer = 10
         ' Draws eleven ticks, at each tenth of the timeline including both ends.
         For iCount As Integer = 0 To iTimeTickCount
-            Dim oTickPT As Point = New Point(_iGraphOriginX + iCount * (dInBoxWidth / 10), _iGraphOriginY)
+            Dim oTickPT As Point = New Point(_iGraphOriginX + iCount * (dInBoxWidth / iTimeTickCount), _iGraphOriginY)
 
             oGraph.DrawLine(oPen, oTickPT.X, oTickPT.Y - 4, oTickPT.X, oTickPT.Y + 4)
         Next
@@ -558,7 +558,7 @@ Public Class ctlTimeLine
         Dim iKeyframecount As Integer = 4
         Dim dStartAt As Double = 0.5
         Dim dTotalDuration As Double = 1 - dStartAt
-        Dim dTimeslot As Double = dTotalDuration / Convert.ToDouble(iKeyframecount)
+        Dim dTimeslot As Double = dTotalDuration / iKeyframecount
 
         ' Runs five times (0 to 4 inclusive) at fractions 0.5, 0.625, 0.75, 0.875 and 1.0. Each
         ' point is 20 from the pin, the bearing steps by asRads(90), and Z climbs 55, 57.5, 60,
@@ -566,7 +566,7 @@ Public Class ctlTimeLine
         For iInx As Integer = 0 To iKeyframecount
             BrgDistCalc2D(dTopinX, dTopinY, dEndBearing, dEndCloseness, dEndLocX, dEndLocY)
             Dim sSettings As String = dEndLocX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dEndLocY.ToString("0.000", CultureInfo.InvariantCulture) & "," & dEndLocZ.ToString("0.000", CultureInfo.InvariantCulture)
-            AddTimeLineEntry(dStartAt + Convert.ToDouble(iInx) * dTimeslot, sSettings)
+            AddTimeLineEntry(dStartAt + iInx * dTimeslot, sSettings)
 
             'Update loc
             dEndBearing -= asRads(360 / iKeyframecount)
@@ -627,9 +627,7 @@ Public Class ctlTimeLine
                 Dim dToX As Double = 0
                 Dim dToY As Double = 0
                 BrgDistCalc2D(oStartF.X, oStartF.Y, dMainBearing, dDefaultViewerHeight, dToX, dToY)
-                dMainBearing += (2 * Math.PI) / ToDouble(idefaultPaths)
-
-                Dim dTimeValue As Double = ToDouble(iPath) / ToDouble(idefaultPaths)
+                dMainBearing += (2 * Math.PI) / idefaultPaths
 
                 Dim sThisPT As String = dToX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dToY.ToString("0.000", CultureInfo.InvariantCulture) & "," & (oStartF.Z + dDefaultViewerDist).ToString("0.000", CultureInfo.InvariantCulture) & ",Smooth"
                 AddTimeLineEntry(999, sThisPT)
