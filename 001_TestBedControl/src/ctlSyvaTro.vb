@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Imports System.IO
 Imports WebSocket4Net
 Partial Public Class ctlSyvaTro
-    Private delegate Sub SetTextBoxDelegate(ByVal TB As TextBox, ByVal txt As String, ByVal bLive As Boolean, ByVal sBallID As String)
+    Private Delegate Sub SetTextBoxDelegate(ByVal TB As TextBox, ByVal txt As String, ByVal bLive As Boolean, ByVal sBallID As String)
     Private Delegate Sub SetButtonTextDelegate(ByVal B As Button, ByVal txt As String)
     Private Delegate Sub SetButtonVisDelegate(ByVal B As Button, ByVal bVis As Boolean)
     Private Delegate Sub ClearTextBoxDelegate()
@@ -210,7 +210,7 @@ Partial Public Class ctlSyvaTro
 
             For I = 0 To 4
                 Dim dNew As New pelritoMaths.dPT3d
-                Dim rCurr As Double = Convert.ToDouble(I)
+                Dim rCurr As Double = I
                 pelritoMaths.BrgDistCalc2D(lstLocs(iPart - 1).dPT.X, lstLocs(iPart - 1).dPT.Y, dBrg, (dDist1 * rCurr), dNew.X, dNew.Y)
                 dNew.Z = lstLocs(iPart - 1).dPT.Z + (dZDist1 * rCurr)
                 Dim dTNew As Double = lstLocs(iPart - 1).dTime + (dTDist1 * rCurr)
@@ -530,7 +530,7 @@ Partial Public Class ctlSyvaTro
 
 
     End Function
-    Private Sub CheckedListBox1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles chkHistoric.SelectedIndexChanged
+    Private Sub chkHistoric_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles chkHistoric.SelectedIndexChanged
 
     End Sub
     Private Sub TimerInstruction_Tick(sender As System.Object, e As System.EventArgs) Handles TimerInstruction.Tick
