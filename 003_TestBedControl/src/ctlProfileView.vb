@@ -68,12 +68,11 @@ Public Class ctlProfileView
 
         Dim listPoints As List(Of System.Drawing.Point) = New List(Of System.Drawing.Point)
         Dim iHeight As Integer = picProfile.Height - 1
-        Dim iWidth2 As Integer = picProfile.Width - 0
+        Dim iWidth2 As Integer = picProfile.Width
 
         Dim dRange As Double = _dMax - _dMin
         Dim dScalefactorV As Double = iHeight / dRange
         Dim dScalefactorH As Double = iWidth2 / (_listProfileZ.Count - 1)
-        Dim sb As New System.Drawing.SolidBrush(c)
 
         If _bmpGrass Is Nothing Then Exit Sub
 
@@ -117,7 +116,7 @@ Public Class ctlProfileView
     Private Sub FillProfile(ByVal g As System.Drawing.Graphics, ByVal iDrawTo As Integer, ByVal c As Color, ByVal bSolid As Boolean)
         Dim listPoints As List(Of System.Drawing.Point) = New List(Of System.Drawing.Point)
         Dim iHeight As Integer = picProfile.Height - 1
-        Dim iWidth As Integer = picProfile.Width - 0
+        Dim iWidth As Integer = picProfile.Width
 
         Dim dRange As Double = _dMax - _dMin
 

@@ -484,7 +484,6 @@ Public Class ctlTimeLine
 
         Dim dTeeX As Double = getCSVFieldN(0, sTEECoord, ",")
         Dim dTeeY As Double = getCSVFieldN(1, sTEECoord, ",")
-        Dim dtz As Double = 55
         Dim dPinX As Double = getCSVFieldN(0, sPINCoord, ",")
         Dim dPinY As Double = getCSVFieldN(1, sPINCoord, ",")
         Dim dPinZ As Double = 55
@@ -555,7 +554,6 @@ Public Class ctlTimeLine
                 pelritoMaths.BrgDistCalc2D(PINCoord.X, PINCoord.Y, dBrg, camAltitude, dTargX, dTargY)
                 dBrg += 2 * Math.PI / iSteps
 
-                Dim dTimeFraction As Double = iInx / iSteps
                 Dim sCSV As String = dTargX.ToString("0.000", CultureInfo.InvariantCulture) & "," & dTargY.ToString("0.000", CultureInfo.InvariantCulture) & "," & (PINCoord.Z + zOffset).ToString("0.000", CultureInfo.InvariantCulture) & ",Smooth"
                 AddTimeLineEntry(999, sCSV)
             Next
