@@ -101,8 +101,8 @@ class UnigineApp {
     static bool _bMoveBallWithPutt = false;
     static int _iPuttHoleNum = 0;
     static bool _bFadePuttMarker = true;
-    static Interpreter.Function3 _obj1;
-    static Interpreter.Function1d _obj2;
+    static Interpreter.Function3 _myMouseMove;
+    static Interpreter.Function1d _myGetPlaybackSpeed;
 
     //Testing
     static ObjectMeshDynamic create_object(mat4 transform) {
@@ -248,8 +248,8 @@ class UnigineApp {
     /// wins. Unknown holes leave dX and dY untouched.
     /// </summary>
     static void GetHoleXY(string sHoleNum, string sGetWhat, ref double dX, ref double dY) {
-        string sFilter = _sCourseRootPath + "\\RAWDATA\\LiveData\\HolesAndTees.CSV";
-        string[] lines = File.ReadAllLines(sFilter);
+        string sFile = _sCourseRootPath + "\\RAWDATA\\LiveData\\HolesAndTees.CSV";
+        string[] lines = File.ReadAllLines(sFile);
 
         foreach (string line in lines) {
             string[] f = line.Split(',');
@@ -420,15 +420,15 @@ class UnigineApp {
     /// Called from the world script. Mode -1 only reports the camera position for billboard
     /// scaling. Modes 0 and 1 are clicks whose meaning depends on the click mode set from the menu.
     /// </summary>
-    static void mouse_move(Variable p1, Variable a0, Variable a1) {
+    static void mouse_move(Variable vMode, Variable a0, Variable a1) {
         if (!_bProcessMouseMoves) return;
         try {
-            int iMode = p1.getInt();
+            int iMode = vMode.getInt();
             if (iMode == -1) {
-                vec3 p0b = a0.getVec3();
-                _dptCurrentCameraLoc.X = p0b.x;
-                _dptCurrentCameraLoc.Y = p0b.y;
-                _dptCurrentCameraLoc.Z = p0b.z;
+                vec3 p0 = a0.getVec3();
+                _dptCurrentCameraLoc.X = p0.x;
+                _dptCurrentCameraLoc.Y = p0.y;
+                _dptCurrentCameraLoc.Z = p0.z;
                 return;
             }
             if (_iClickMode == 0) return;
@@ -448,15 +448,15 @@ class UnigineApp {
                 }
 
                 vec3 p0 = a0.getVec3();
-                vec3 p1b = a1.getVec3();
+                vec3 p1 = a1.getVec3();
                 Log.warning("v1={0} {1} {2}", p0.x, p0.y, p0.z);
-                Log.warning("v2={0} {1} {2}", p1b.x, p1b.y, p1b.z);
+                Log.warning("v2={0} {1} {2}", p1.x, p1.y, p1.z);
                 vec3 v0 = new vec3();
                 vec3 hit_point = new vec3();
                 vec4 hit_normal = new vec4();
                 if (_myTer == null)
                     return;
-                int n = _myTer.getIntersection(p0, p1b, ref v0, ref hit_point, ref hit_normal, 0, 0);
+                int n = _myTer.getIntersection(p0, p1, ref v0, ref hit_point, ref hit_normal, 0, 0);
                 if (n > 0) {
                     string sPath = _sCourseRootPath + "\\data\\ModelLibraries\\nodes\\" + sTreeNode + ".node";
                     AddExternalNode(editor, sPath, v0.x, v0.y, (float)dScale, (float)dRotate, _myTer, "Tree" + DateTime.Now.Ticks.ToString());
@@ -469,14 +469,14 @@ class UnigineApp {
                     bool bRes = _myMenu.AddTrackPoint(1, p0.x, p0.y, p0.z, true);
                 }
                 else if (iMode == 1) {
-                    vec3 p1b = a1.getVec3();
+                    vec3 p1 = a1.getVec3();
                     vec3 v0 = new vec3();
                     vec3 hit_point = new vec3();
                     vec4 hit_normal = new vec4();
                     if (_myTer== null) {
                        return;
                     }
-                    int n = _myTer.getIntersection(p0, p1b, ref v0, ref hit_point, ref hit_normal, 0, 0);
+                    int n = _myTer.getIntersection(p0, p1, ref v0, ref hit_point, ref hit_normal, 0, 0);
                     if (n > 0) {
                         // Clicked points go 1 m above the terrain hit.
                         bool bRes = _myMenu.AddTrackPoint(2, v0.x, v0.y, v0.z + 1f, true);
@@ -491,12 +491,12 @@ class UnigineApp {
                 //putting STEP
                 if (iMode == 1) {
                     vec3 p0 = a0.getVec3();
-                    vec3 p1b = a1.getVec3();
+                    vec3 p1 = a1.getVec3();
                     vec3 v0 = new vec3();
                     vec3 hit_point = new vec3();
                     vec4 hit_normal = new vec4();
                     if (_myTer==null) return;
-                    int n = _myTer.getIntersection(p0, p1b, ref v0, ref hit_point, ref hit_normal, 0, 0);
+                    int n = _myTer.getIntersection(p0, p1, ref v0, ref hit_point, ref hit_normal, 0, 0);
                     if (n > 0) {
                         _myMenu.AddManualBallLocation(v0.x, v0.y, v0.z);
                     }
@@ -506,22 +506,22 @@ class UnigineApp {
                 //Tweak The NODE
                 if (iMode == 1) {
                     vec3 p0 = a0.getVec3();
-                    vec3 p1b = a1.getVec3();
+                    vec3 p1 = a1.getVec3();
                     vec3 hit_loc = new vec3();
                     vec3 hit_point = new vec3();
                     vec4 hit_normal = new vec4();
                     int s = 0;
                     int r = 0;
-                    Node nTweak = editor.getIntersection(p0, p1b, ref hit_loc, ref hit_point, ref hit_normal, ref s, ref r);
+                    Node nTweak = editor.getIntersection(p0, p1, ref hit_loc, ref hit_point, ref hit_normal, ref s, ref r);
                     // A hit at X and Y both zero is treated as no hit. The terrain itself is never
                     // offered for tweaking.
                     if (nTweak != null && (hit_loc.x != 0 || hit_loc.y != 0)) {
-                        string s1 = nTweak.getName();
-                        mat4 m1 = nTweak.getWorldTransform();
-                        if (s1 == "MainTerrain") return;
+                        string sName = nTweak.getName();
+                        mat4 t = nTweak.getWorldTransform();
+                        if (sName == "MainTerrain") return;
 
                         // m00 is passed as the node's scale and assumes no rotation in that axis.
-                        _myMenu.SetNodeForTweak(s1, m1.m03, m1.m13, m1.m23, m1.m00);
+                        _myMenu.SetNodeForTweak(sName, t.m03, t.m13, t.m23, t.m00);
                     }
                 }
 
@@ -529,12 +529,12 @@ class UnigineApp {
                 //Syvatro Tweak
                 if (iMode == 1) {
                     vec3 p0 = a0.getVec3();
-                    vec3 p1b = a1.getVec3();
+                    vec3 p1 = a1.getVec3();
                     vec3 v0 = new vec3();
                     vec3 hit_point = new vec3();
                     vec4 hit_normal = new vec4();
                     if (_myTer==null) return;
-                    int n = _myTer.getIntersection(p0, p1b, ref v0, ref hit_point, ref hit_normal, 0, 0);
+                    int n = _myTer.getIntersection(p0, p1, ref v0, ref hit_point, ref hit_normal, 0, 0);
                     if (n > 0) {
                         _myMenu.AddManualBallLocationForSyvaTro(v0.x, v0.y, v0.z);
                     }
@@ -677,22 +677,22 @@ class UnigineApp {
         for (int iX = 0; iX < iCnt; iX++) {
             for (int iY = 0; iY < iCnt; iY++) {
                 string sID = "SRTM" + iX.ToString() + "x" + iY.ToString();
-                string sFilter = _sCourseRootPath + "\\data\\SRTM_meshes\\" + sID + ".mesh";
-                if (File.Exists(sFilter)) {
+                string sFile = _sCourseRootPath + "\\data\\SRTM_meshes\\" + sID + ".mesh";
+                if (File.Exists(sFile)) {
                     // The 5×5 grid is centred on the origin with 2048 spacing. Index 2 is at 0 and
                     // the ends are at ±4096. Y is inverted, so row 0 lies at +4096.
                     int iMid = (iCnt - 1) / 2;
                     float dx1 = (iX - iMid) * 2048;
                     float dy1 = (iMid - iY) * 2048;
                     float dz1 = 0;
-                    ObjectMeshStatic mesh_fase = ObjectMeshStatic.create(sFilter, 0);
+                    ObjectMeshStatic mesh_fase = ObjectMeshStatic.create(sFile, 0);
                     for (int i = 0; i < mesh_fase.getNumSurfaces(); i++) {
                         mesh_fase.setMaterial(sID, i);
                         mesh_fase.setProperty("surface_base", i);
                     }
                     mat4 trTrans = MathLib.translate(new vec3(dx1, dy1, dz1));
                     mesh_fase.setWorldTransform(trTrans);
-                    mesh_fase.setName(Path.GetFileNameWithoutExtension(sFilter));
+                    mesh_fase.setName(Path.GetFileNameWithoutExtension(sFile));
                     editor.addNode(mesh_fase.getNode());
                     iLoaded += 1;
                 }
@@ -741,12 +741,12 @@ class UnigineApp {
         }
         string sTilesPath = _sCourseRootPath + "\\data\\Tiles";
         Directory.CreateDirectory(sTilesPath);
-        string dResFile = sTilesPath + "\\CourseGrain.dds";
+        string sResFile = sTilesPath + "\\CourseGrain.dds";
         string sFile = _sCourseRootPath + "\\RAWDATA\\Aerial\\" + _sCourseName + ".jpg";
         MessageBox.Show("Load " + sFile);
         // Once CourseGrain.dds exists, the stored tiles are applied without re-cutting the aerial.
         // Delete that file to force a re-cut.
-        if (File.Exists(dResFile)) {
+        if (File.Exists(sResFile)) {
             int iSurfaceX = _myTer.getSurfacesX();
             int iSurfaceY = _myTer.getSurfacesY();
             for (int x = 0; x < iSurfaceX; x++) {
@@ -758,7 +758,7 @@ class UnigineApp {
                     }
                 }
             }
-            _myTer.setDiffuseTextureName(dResFile);
+            _myTer.setDiffuseTextureName(sResFile);
             MessageBox.Show("Aerial Quickly Applied");
             return;
         }//file exists
@@ -811,8 +811,8 @@ class UnigineApp {
         // The full image is reduced to 512×512 as the low-resolution texture, and this file marks
         // the carving as done.
         img.resize(512, 512, Image.FILTER_LINEAR);
-        img.save(dResFile, 0.85f);
-        _myTer.setDiffuseTextureName(dResFile);
+        img.save(sResFile, 0.85f);
+        _myTer.setDiffuseTextureName(sResFile);
         newImg.release();
         MessageBox.Show("Aerial Applied");
     }//loadaerial
@@ -1613,24 +1613,24 @@ class UnigineApp {
     static void SetBallColor(string sSetTo) {
         string[] val = sSetTo.Split(',');
         int iAffectNum = pelrito.pelritoUtils.ToInt(val[0]);
-        string sRequest1 = val[1];
-        SetNodeColor("GameBall" + iAffectNum.ToString(), sRequest1);
+        string sColor = val[1];
+        SetNodeColor("GameBall" + iAffectNum.ToString(), sColor);
     }
     static void SetArcColor(string sSetTo) {
         string[] val = sSetTo.Split(',');
         int iAffectNum = pelrito.pelritoUtils.ToInt(val[0]);
-        string sRequest1 = val[1];
+        string sColor = val[1];
         string sMaterial = "PlayerArcColor" + iAffectNum.ToString();
-        SetMaterialColor(sMaterial, sRequest1);
+        SetMaterialColor(sMaterial, sColor);
     }//SetArcColor
 
 
     static void SetSyvatroArcColor(string sSetTo) {
         string[] val = sSetTo.Split(',');
         int iAffectNum = pelrito.pelritoUtils.ToInt(val[0]);
-        string sRequest1 = val[1];
+        string sColor = val[1];
         string sMaterial = "SyvatroArcColor" + iAffectNum.ToString();
-        SetMaterialColor(sMaterial, sRequest1);
+        SetMaterialColor(sMaterial, sColor);
     }//SetSyvatroArcColor
 
 
@@ -3166,12 +3166,12 @@ class UnigineApp {
             LoadCourseVariables();
             // The delegates are held in static fields, so they stay alive while the native
             // interpreter keeps calls into them.
-            _obj1 = mouse_move;
+            _myMouseMove = mouse_move;
             // Extern functions are registered before Engine.init, so world scripts can find them
             // when they load.
-            Unigine.Interpreter.addExternFunction("mousemove", _obj1, "");
-            _obj2 = get_playback_speed;
-            Unigine.Interpreter.addExternFunction("getplaybackspeed", _obj2, "");
+            Unigine.Interpreter.addExternFunction("mousemove", _myMouseMove, "");
+            _myGetPlaybackSpeed = get_playback_speed;
+            Unigine.Interpreter.addExternFunction("getplaybackspeed", _myGetPlaybackSpeed, "");
             engine = Engine.init(16397, args, "", "");
             LoadMainMenu();
 
