@@ -280,8 +280,7 @@ class UnigineApp {
     }
 
     /// <summary>
-    /// Despite the variable names, columns 3 and 4 are the pin position, so each flag is dropped
-    /// onto the terrain at its pin.
+    /// Columns 3 and 4 are the pin position, so each flag is dropped onto the terrain at its pin.
     /// </summary>
     static void UpdateFlagLocations(Editor editor, mat4 transform, string sCSV) {
 
@@ -298,10 +297,10 @@ class UnigineApp {
             if (f.Length > 4) {
                 int iHole = pelrito.pelritoUtils.ToInt(f[0]);
                 if (iHole > 0) {
-                    double dTeeX = pelrito.pelritoUtils.ToDouble(f[3]);
-                    double dTeeY = pelrito.pelritoUtils.ToDouble(f[4]);
+                    double dPinX = pelrito.pelritoUtils.ToDouble(f[3]);
+                    double dPinY = pelrito.pelritoUtils.ToDouble(f[4]);
                     float lx = 0, ly = 0;
-                    ToLocal(dTeeX, dTeeY, ref lx, ref ly);
+                    ToLocal(dPinX, dPinY, ref lx, ref ly);
                     // The -999.9 sentinel places the flag on the terrain, offset by its own Z
                     // scale.
                     SetNewNodeXYZ("Flag_" + iHole.ToString(), lx, ly, -999.9f, 0f);
@@ -883,8 +882,8 @@ class UnigineApp {
                             dStep = 20;
                             dScale = .5;
                             dRotate = 0;
-                            double dLabelX = 0;
-                            double dLabelY = 0;
+                            double dTreeX = 0;
+                            double dTreeY = 0;
                             double dChildBrg = dBRG;
                             dSideDist += oRandom.NextDouble() * 25;
                             dStep += oRandom.NextDouble() * 10;
@@ -893,14 +892,14 @@ class UnigineApp {
 
                             // Both trees on a step share the same point along the line. The
                             // bearing is then turned a right angle left or right.
-                            pelrito.pelritoUtils.BrgDistCalc2D(dX1, dY1, dChildBrg, dAddedLen, ref dLabelX, ref dLabelY);
+                            pelrito.pelritoUtils.BrgDistCalc2D(dX1, dY1, dChildBrg, dAddedLen, ref dTreeX, ref dTreeY);
                             if (i == 1)
                                 dChildBrg -= pelrito.pelritoUtils.PIDIV2;
                             else
                                 dChildBrg += pelrito.pelritoUtils.PIDIV2;
-                            pelrito.pelritoUtils.BrgDistCalc2D(dLabelX, dLabelY, dChildBrg, dSideDist, ref dLabelX, ref dLabelY);
+                            pelrito.pelritoUtils.BrgDistCalc2D(dTreeX, dTreeY, dChildBrg, dSideDist, ref dTreeX, ref dTreeY);
                             float lx = 0, ly = 0;
-                            ToLocal(dLabelX, dLabelY, ref lx, ref ly);
+                            ToLocal(dTreeX, dTreeY, ref lx, ref ly);
                             AddExternalNode(editor, sFile, lx, ly, (float)dScale, (float)dRotate, _myTer, "Tree" + iTreeID.ToString());
                             iTreeID++;
                         }
@@ -1076,27 +1075,27 @@ class UnigineApp {
 
         List<float> myArcValues = new List<float>();
 
-        float dCurBrg = 0;
+        float dAlong = 0;
         float myz = 0;
 
         //default settings indicate that the arc should start at zero
         float dHgtFactor = .6f;
-        // tanhalf is the circle radius. For a length of 100 and a factor of .6 it is 100 / 2 / .6
+        // The circle radius. For a length of 100 and a factor of .6 it is 100 / 2 / .6
         // = 83.33.
-        float tanhalf = dTargetArcLen / 2 / dHgtFactor;
+        float dRadius = dTargetArcLen / 2 / dHgtFactor;
 
         float dAdj = 0;
 
         // dMidValue is the circle height at the start point, subtracted so that the first sample
         // is zero. For 100 m: dAdj = .4 * 83.33 - 83.33 = -50, so mid = sqrt(83.33² - 50²) =
         // 66.67.
-        dAdj = (1 - dHgtFactor) * tanhalf - tanhalf;
-        float dMidValue = (float)Math.Sqrt(tanhalf * tanhalf - dAdj * dAdj);
-        for (dCurBrg = 0; dCurBrg < dTargetArcLen; dCurBrg += dInterval) {
-            dAdj = dCurBrg + (1 - dHgtFactor) * tanhalf - tanhalf;
+        dAdj = (1 - dHgtFactor) * dRadius - dRadius;
+        float dMidValue = (float)Math.Sqrt(dRadius * dRadius - dAdj * dAdj);
+        for (dAlong = 0; dAlong < dTargetArcLen; dAlong += dInterval) {
+            dAdj = dAlong + (1 - dHgtFactor) * dRadius - dRadius;
             // At 50 m along, dAdj is 0, so z = 83.33 - 66.67 = 16.67, which is the peak. At 100 m,
             // dAdj is +50 and z returns to 0.
-            myz = (float)(Math.Sqrt(tanhalf * tanhalf - dAdj * dAdj)) - dMidValue;
+            myz = (float)(Math.Sqrt(dRadius * dRadius - dAdj * dAdj)) - dMidValue;
             myArcValues.Add(myz);
         }
         return myArcValues;
