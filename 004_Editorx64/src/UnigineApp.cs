@@ -412,8 +412,7 @@ class UnigineApp {
 
 
     static double get_playback_speed(Variable vCurrentTime) {
-        float f = vCurrentTime.getFloat();
-        return _myMenu.getPlayBackSpeed(f);
+        return _myMenu.getPlayBackSpeed(vCurrentTime.getFloat());
     }
     /// <summary>
     /// Called from the world script. Mode -1 only reports the camera position for billboard
@@ -562,9 +561,9 @@ class UnigineApp {
 
         Editor editor = Editor.get();
         string[] val = sXYZ.Split(',');
-        float lx = (float)pelrito.pelritoUtils.ToFloat(val[0]);
-        float ly = (float)pelrito.pelritoUtils.ToFloat(val[1]);
-        float lz = (float)pelrito.pelritoUtils.ToFloat(val[2]);
+        float lx = pelrito.pelritoUtils.ToFloat(val[0]);
+        float ly = pelrito.pelritoUtils.ToFloat(val[1]);
+        float lz = pelrito.pelritoUtils.ToFloat(val[2]);
         AddCylinderPuttNode(editor, lx, ly, lz, 1, 1, sName, false, false);
         SetNewNodeScale(sName, 100, 100, 100);
 
@@ -1184,8 +1183,7 @@ class UnigineApp {
     static ObjectMeshStatic AddCylinder(Editor editor, float lx, float ly, float lz,
                                          float fRad, float fLen, string sName, bool bDisabled, bool bShadow) {
 
-        Mesh myMesh=null;
-        myMesh=Mesh.create();
+        Mesh myMesh = Mesh.create();
         myMesh.addCylinderSurface("S1", fRad, fLen, 3, 8);
         ObjectMeshStatic mesh = ObjectMeshStatic.create(myMesh);
         mesh.setWorldTransform(MathLib.translate(new vec3(lx, ly, lz)));
@@ -2174,7 +2172,7 @@ class UnigineApp {
         mat4 tLatest = nLatest.getWorldTransform();
         double d3dDist = pelrito.pelritoUtils.GetDist3d(tTee.m03, tTee.m13, tTee.m23, tLatest.m03, tLatest.m13, tLatest.m23);
         double dCarry = pelrito.pelritoUtils.GetDist(tTee.m03, tTee.m13, tLatest.m03, tLatest.m13);
-        double dHeight = (double)tLatest.m23 - (double)tTee.m23;
+        double dHeight = (double)tLatest.m23 - tTee.m23;
         _myMenu.SendCarryDistBack(dCarry, dHeight);
     }
 
