@@ -995,7 +995,7 @@ class UnigineApp {
         _fPlayerPipeWidthfactor = pelrito.pelritoUtils.ToFloat(GetDefaultedSetting("PLAYERPIPEWIDTHFACTOR", sCSV, ".1"));
     }//LoadCourseVariables
 
-    #region CrudeNonResponsivePusherWall
+    #region Scene
     static void JumpToCamera(string sCamName) {
         Editor editor = Editor.get();
         SetCamera(editor, sCamName);
