@@ -229,7 +229,7 @@ namespace Editor_x64
             this.btnAddPins.TabIndex = 10;
             this.btnAddPins.Text = "Update Tees && Pins";
             this.btnAddPins.UseVisualStyleBackColor = false;
-            this.btnAddPins.Click += new System.EventHandler(this.button3_Click);
+            this.btnAddPins.Click += new System.EventHandler(this.btnAddPins_Click);
             // 
             // btnTweak
             // 

@@ -165,13 +165,13 @@ namespace Editor_x64
             return true;
         }
 
-        public void SendCarryDistBack(double d, double dHgt)
+        public void SendCarryDistBack(double dCarry, double dHgt)
         {
             // This assumes the Syvatro window has been opened at least once, because only the
             // stats window is null-checked.
-            _frmSyvatro.SendCarryDistBack(d);
+            _frmSyvatro.SendCarryDistBack(dCarry);
             if (_frmSyvaTroStats != null)
-                _frmSyvaTroStats.myRefresh(d, dHgt);
+                _frmSyvaTroStats.myRefresh(dCarry, dHgt);
 
         }
 
@@ -423,7 +423,7 @@ namespace Editor_x64
             }
 
             if (e2.iFunction == 29) // speed update
-                StatsUpdateMessage(e2.sParams); ;
+                StatsUpdateMessage(e2.sParams);
             if (e2.iFunction == 30) // reset
             {
                 ClearStats();
@@ -588,7 +588,7 @@ namespace Editor_x64
             if (e2.iFunction == 4) // put profile on off
             {
                 // Only the exact text "ON" makes the profile visible; any other value hides it.
-                _frmPuttProfile.Visible = (e2.sParams == "ON" ? true : false);
+                _frmPuttProfile.Visible = e2.sParams == "ON";
             }
             if (e2.iFunction == 5)
             {
@@ -643,14 +643,14 @@ namespace Editor_x64
 
         private void PositionProfileScreen()
         {
-            string _sPath = _sDataFolder + @"\CourseSettings.TXT";
+            string sPath = _sDataFolder + @"\CourseSettings.TXT";
             // Missing settings are passed through ToInt; the form's size and position come
             // entirely from these three values. For example, with a 1920x1040 working area, an
             // edge of 100, a height of 200 and a bottom of 50, the form sits at left 100, top 790,
             // width 1720.
-            int iEdge = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEEDGE", _sPath));
-            int iHeight = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEHEIGHT", _sPath));
-            int iBottom = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEBOTTOM", _sPath));
+            int iEdge = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEEDGE", sPath));
+            int iHeight = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEHEIGHT", sPath));
+            int iBottom = pelritoUtils.ToInt(pelritoUtils.GetSetting("PROFILEBOTTOM", sPath));
 
             _frmPuttProfile.StartPosition = FormStartPosition.Manual;
             _frmPuttProfile.Height = iHeight;
@@ -820,7 +820,7 @@ namespace Editor_x64
                 _frmGroupControl.AddGroup(sHole, sGroup, sMaterial);
             }
 
-        private void button3_Click(object sender, EventArgs e)
+        private void btnAddPins_Click(object sender, EventArgs e)
         {
             RaiseMenuEvent(sender, 80, "");
         }

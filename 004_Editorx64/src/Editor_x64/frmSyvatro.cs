@@ -46,9 +46,9 @@ namespace Editor_x64
         /// <summary>
         /// The carry the engine measured, in metres: shown here and handed to ctlSyvaTro.
         /// </summary>
-        public void SendCarryDistBack(double d)
+        public void SendCarryDistBack(double dCarry)
         {
-            string sCarry = d.ToString("0.00", CultureInfo.InvariantCulture);
+            string sCarry = dCarry.ToString("0.00", CultureInfo.InvariantCulture);
             lblCarry.Text = "Carry: " + sCarry + " m";
             WriteInstruction("CARRY:" + sCarry);
         }
