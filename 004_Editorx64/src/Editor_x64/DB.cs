@@ -48,12 +48,12 @@ namespace Editor_x64
         //-------------------------------------------------------------------------------------------
         public static string GetPlayerShortName(string sID)
         {
-            string sTemp = GetPlayerGameInfo(sID);
+            string sPlayerLine = GetPlayerGameInfo(sID);
             // An empty result covers both a missing file and an unknown ID.
-            if (sTemp == "")
+            if (sPlayerLine == "")
                 return "UNK";
 
-            string[] parts = sTemp.Split(',');
+            string[] parts = sPlayerLine.Split(',');
             // The short name is the fifth field; a matched line with fewer than five fields throws
             // IndexOutOfRangeException.
             return parts[4];

@@ -3,7 +3,7 @@ using System;
 namespace Editor_x64
 {
     /// <summary>
-    /// EventArgs carrier; sParams is free text that no shown code parses.
+    /// EventArgs carrier: iFunction is the event's code and sParams its parameter text.
     /// </summary>
     public class mySyvatroEventArgs : EventArgs
     {
