@@ -68,11 +68,8 @@ namespace Editor_x64
             }
             string defTemplate = TestBedControl.pelritoUtils.ReadCompleteFile(@"D:\my UniGen Projects\Beta1\Resources\FlyThrough.track");
 
-            string data1 = MyTimeLine1.GenXML();
-            string data2 = MyTimeLine2.GenXML();
-
-            defTemplate = defTemplate.Replace("{FLYCAMARRAY}", data1);
-            defTemplate = defTemplate.Replace("{FLYCAMFOCUSARRAY}", data2);
+            defTemplate = defTemplate.Replace("{FLYCAMARRAY}", MyTimeLine1.GenXML());
+            defTemplate = defTemplate.Replace("{FLYCAMFOCUSARRAY}", MyTimeLine2.GenXML());
 
             TestBedControl.pelritoUtils.WriteCompleteFile(_sDataFolder + @"\Tracks\" + txtTrackName.Text + ".track", defTemplate, false);
         }
