@@ -104,10 +104,10 @@ Partial Public Class ctlSyvaTro
         ' Commas in the tee XYZ become spaces because SimpleExtract ends a value at the first
         ' comma; UpdateOrigin turns them back. The trailing comma ends the ShotOrientation value.
         Const sExtraBit As String = ",{""ShotOrigin"":""{XYZ}"",""ShotOrientation"":""{BRG}"",}"
-        Dim Temp As String = sExtraBit
-        Temp = Temp.Replace("{XYZ}", txtXYZ.Text.Replace(",", " "))
-        Temp = Temp.Replace("{BRG}", txtBrg.Text)
-        sMsg &= Temp
+        Dim sAdd As String = sExtraBit
+        sAdd = sAdd.Replace("{XYZ}", txtXYZ.Text.Replace(",", " "))
+        sAdd = sAdd.Replace("{BRG}", txtBrg.Text)
+        sMsg &= sAdd
 
         ' A later message with the same shot id overwrites this file, so the last message of a
         ' shot is the one kept.
