@@ -385,8 +385,8 @@ Public Class ctlProfileView
 
 
     Private Function GetSettingWithDefault(ByVal strSetting As String, ByVal strSettingFile As String, ByVal sDefault As String)
-        Dim iDummy As Integer = -1
-        Dim sVal As String = pelritoUtils.GetSetting(strSetting, strSettingFile, iDummy)
+        Dim iLine As Integer = -1
+        Dim sVal As String = pelritoUtils.GetSetting(strSetting, strSettingFile, iLine)
 
         ' An empty value is replaced by the default and written back, so the file fills in on
         ' first use.

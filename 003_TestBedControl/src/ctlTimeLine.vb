@@ -203,24 +203,23 @@ Public Class ctlTimeLine
     ''' (0.8, 100) give "-0.100000 -15.000000 0.100000 15.000000".
     ''' </summary>
     Private Function GenHandles(iInx As Integer, iPart As Integer) As String
-        Dim htime1 As Double = 0
-        Dim value1 As Double = 0
-        Dim htime2 As Double = 0
-        Dim value2 As Double = 0
+        Dim dInTime As Double = 0
+        Dim dInValue As Double = 0
+        Dim dOutTime As Double = 0
+        Dim dOutValue As Double = 0
         If iInx > 0 Then
-            htime1 = (_MyTimeLineEntries(iInx - 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
-            value1 = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx - 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
+            dInTime = (_MyTimeLineEntries(iInx - 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
+            dInValue = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx - 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
         End If
         If iInx + 1 < _MyTimeLineEntries.Count Then
-            htime2 = (_MyTimeLineEntries(iInx + 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
-            value2 = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx + 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
+            dOutTime = (_MyTimeLineEntries(iInx + 1).dTimeFraction - _MyTimeLineEntries(iInx).dTimeFraction) / 3
+            dOutValue = (getCSVFieldN(iPart, _MyTimeLineEntries(iInx + 1).sSetting, ",") - getCSVFieldN(iPart, _MyTimeLineEntries(iInx).sSetting, ",")) / 3
         End If
-        htime1 = (htime1 - htime2) / 2
-        value1 = (value1 - value2) / 2
-        htime2 = -htime1
-        value2 = -value1
-        Dim sHandles As String = " handles=""" & htime1.ToString("0.000000", CultureInfo.InvariantCulture) & " " & value1.ToString("0.000000", CultureInfo.InvariantCulture) & " " & htime2.ToString("0.000000", CultureInfo.InvariantCulture) & " " & value2.ToString("0.000000", CultureInfo.InvariantCulture) & """"
-        Return sHandles
+        dInTime = (dInTime - dOutTime) / 2
+        dInValue = (dInValue - dOutValue) / 2
+        dOutTime = -dInTime
+        dOutValue = -dInValue
+        Return " handles=""" & dInTime.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dInValue.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dOutTime.ToString("0.000000", CultureInfo.InvariantCulture) & " " & dOutValue.ToString("0.000000", CultureInfo.InvariantCulture) & """"
     End Function
 
 
